@@ -1,0 +1,56 @@
+Partial Class FrmDefPonte
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents CboCat As System.Windows.Forms.ComboBox
+    Friend WithEvents GrdMat As System.Windows.Forms.DataGridView
+    Friend WithEvents GrpDati As System.Windows.Forms.GroupBox
+    Friend WithEvents RbtDatoUte As System.Windows.Forms.RadioButton
+    Friend WithEvents RbtDato10355 As System.Windows.Forms.RadioButton
+    Friend WithEvents RbtDato10456 As System.Windows.Forms.RadioButton
+    Friend WithEvents RbtDato10351 As System.Windows.Forms.RadioButton
+    Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
+    Friend WithEvents Label10 As System.Windows.Forms.Label
+    Friend WithEvents TxtLambda As System.Windows.Forms.TextBox
+    Friend WithEvents Label11 As System.Windows.Forms.Label
+    Friend WithEvents CboCatMat As System.Windows.Forms.ComboBox
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents Label13 As System.Windows.Forms.Label
+    Friend WithEvents TxtMu As System.Windows.Forms.TextBox
+    Friend WithEvents TxtDescrMat As System.Windows.Forms.TextBox
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents GrdSpessOrizz As System.Windows.Forms.DataGridView
+    Friend WithEvents Column6 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents Column9 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents GrdSpessVert As System.Windows.Forms.DataGridView
+    Friend WithEvents CtmMat As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents MnuCopia As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MnuIns As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MnuDivVert As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents PicGraf As System.Windows.Forms.PictureBox
+    Friend WithEvents BtnCalc As System.Windows.Forms.Button
+    Friend WithEvents Label16 As System.Windows.Forms.Label
+    Friend WithEvents TxtDescrPonte As System.Windows.Forms.TextBox
+    Friend WithEvents MnuElim As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents PnlGraf As System.Windows.Forms.Panel
+    Friend WithEvents BtnZoomPiu As System.Windows.Forms.Button
+    Friend WithEvents BtnZoomMeno As System.Windows.Forms.Button
+    Friend WithEvents TabPonte As System.Windows.Forms.TabControl
+    Friend WithEvents TabPage2 As System.Windows.Forms.TabPage
+    Friend WithEvents TabPage3 As System.Windows.Forms.TabPage
+    Friend WithEvents TabPage4 As System.Windows.Forms.TabPage
+    Friend WithEvents TipMat As System.Windows.Forms.ToolTip
+    Friend WithEvents Label21 As System.Windows.Forms.Label
+    Friend WithEvents GrpRs As System.Windows.Forms.GroupBox
+    Friend WithEvents TxtRsiOb As System.Windows.Forms.TextBox
+    Friend WithEvents Label28 As System.Windows.Forms.Label
+    Friend WithEvents Label29 As System.Windows.Forms.Label
+    Friend WithEvents TxtRsiOa As System.Windows.Forms.TextBox
+    Friend WithEvents Label26 As System.Windows.Forms.Label
+    Friend WithEvents Label27 As System.Windows.Forms.Label
+    Friend WithEvents TxtRsiV As System.Windows.Forms.TextBox
+    Friend WithEvents Label24 As System.Windows.Forms.Label
+    Friend WithEvents Label25 As System.Windows.Forms.Label
+    Friend WithEvents TxtRse As System.Windows.Forms.TextBox
+    Friend WithEvents Label22 As System.Windows.Forms.Label
+End Class
