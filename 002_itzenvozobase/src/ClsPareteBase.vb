@@ -1,7 +1,7 @@
 Imports System.Collections.ObjectModel
 Imports System.Data.OleDb
 Imports System.Data.SQLite
-Imports MigraDoc.DocumentObjectModel
+Imports MigraDocCore.DocumentObjectModel
 
 #Region "parete APE"
 Public Class ClsPareteBase

@@ -1,7 +1,7 @@
 Imports System.Data.SQLite
-Imports MigraDoc.DocumentObjectModel
+Imports MigraDocCore.DocumentObjectModel
 Imports System.IO
-Imports MigraDoc.DocumentObjectModel.Tables
+Imports MigraDocCore.DocumentObjectModel.Tables
 
 ''' <summary>
 ''' Wall or floor built from ordered layers, index 0 at the outer face. It holds winter and summer
@@ -487,7 +487,7 @@ Public Class ClsPareteTermica
 
         'create columns
         table.AddColumn("4.6cm")
-        table.AddColumn("1cm").Format.Alignment = MigraDoc.DocumentObjectModel.ParagraphAlignment.Center
+        table.AddColumn("1cm").Format.Alignment = MigraDocCore.DocumentObjectModel.ParagraphAlignment.Center
         table.AddColumn("1.5cm")
         table.AddColumn("9.9cm")
 
@@ -507,7 +507,7 @@ Public Class ClsPareteTermica
         ' temp file.
         sFile = My.Computer.FileSystem.SpecialDirectories.Temp & "\graf" & nrCalc & ".png"
         ZenvozoGraf.Grafico(Nothing, Me, 10, 20, 10, 20, 1, sFile, 175, 175, 100)   'crea grafico e salva in file
-        row.Cells(0).AddParagraph.Format.Alignment = MigraDoc.DocumentObjectModel.ParagraphAlignment.Center
+        row.Cells(0).AddParagraph.Format.Alignment = MigraDocCore.DocumentObjectModel.ParagraphAlignment.Center
 
         row.Cells(0).Elements.OfType(Of Paragraph).First.AddImage(sFile)
 
@@ -549,7 +549,7 @@ Public Class ClsPareteTermica
         table = sec.AddTable() 'nCol = 9 +1
         table.Borders.Width = 1
         table.Rows.VerticalAlignment = VerticalAlignment.Center
-        table.Format.Alignment = MigraDoc.DocumentObjectModel.ParagraphAlignment.Center
+        table.Format.Alignment = MigraDocCore.DocumentObjectModel.ParagraphAlignment.Center
         table.AddColumn("1.25cm")
 
         For nc = 1 To 9
@@ -625,7 +625,7 @@ Public Class ClsPareteTermica
         table.Borders.Width = 1
         table.Rows.VerticalAlignment = VerticalAlignment.Center
         table.AddColumn("7.5cm").Shading.Color = ZenvozoGraf.lightGray
-        table.AddColumn("9.5cm").Format.Alignment = MigraDoc.DocumentObjectModel.ParagraphAlignment.Center
+        table.AddColumn("9.5cm").Format.Alignment = MigraDocCore.DocumentObjectModel.ParagraphAlignment.Center
 
         row = table.AddRow()
         row.Cells(0).AddParagraph("Spessore [m]")

@@ -9,7 +9,7 @@ Public NotInheritable Class ZenvozoGraf
     Public Shared colIcaro As Color = Color.FromArgb(132, 114, 179)
     Public Shared colEureka As Color = Color.FromArgb(100, 183, 153)
     Public Shared colGea As Color = Color.FromArgb(212, 102, 150)
-    Public Shared lightGray As MigraDoc.DocumentObjectModel.Color = MigraDoc.DocumentObjectModel.Color.FromRgb(242, 242, 242)
+    Public Shared lightGray As MigraDocCore.DocumentObjectModel.Color = New MigraDocCore.DocumentObjectModel.Color(242, 242, 242)
 
     ''' <summary>
     ''' The caller may get back the same instance it passed in, so disposing the result can dispose
