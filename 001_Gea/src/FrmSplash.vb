@@ -32,7 +32,7 @@ Public Class FrmSplash
         Select Case bTipoAttiv
             Case TipoAttiv.Demo
                 LblTipoAttiv.Text = "Attivazione: versione a tempo"
-            Case TipoAttiv.TEP, TipoAttiv.TEPRete
+            Case TipoAttiv.tep_codice, TipoAttiv.tep_sito
                 LblTipoAttiv.Text = "Attivazione: "
                 PicTEP.Visible = True
 
@@ -47,7 +47,7 @@ Public Class FrmSplash
             Select Case bTipoAttiv
                 Case TipoAttiv.Demo
                     m = "Versione demo. "
-                Case TipoAttiv.TEP, TipoAttiv.TEPRete
+                Case TipoAttiv.tep_codice, TipoAttiv.tep_sito
                     m = "Attivazione Rivenditore Esempio. "
                 Case Else
                     m = "Attivazione Associazione Esempio. "
