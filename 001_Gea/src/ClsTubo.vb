@@ -118,7 +118,7 @@ Public Class ClsTubo
             CreaTabella(cnn)
         End Try
 
-        sq = "INSERT INTO tubi (ID,  bRug, Di) VALUES (" & ID & ", " & mBrug & ", " & mDi.ToString().VirgPunto() & ")"
+        sq = "INSERT INTO tubi (ID,  bRug, Di) VALUES (" & ID & ", " & mBrug & ", " & VirgPunto(mDi.ToString) & ")"
         cmd.CommandText = sq
         cmd.ExecuteNonQuery()
 
@@ -139,7 +139,7 @@ Public Class ClsTubo
             CreaTabella(cnn, tabella)
         End Try
 
-        sq = "INSERT INTO " & tabella & " (ID, lungh, bRug, Di, ThetaH, mh) VALUES (" & ID & ", " & mLungh.ToString().VirgPunto() & ", " & mBrug & ", " & mDi.ToString().VirgPunto() & ", " & mThetaH.ToString().VirgPunto() & ", " & mMh.ToString().VirgPunto() & ")"
+        sq = "INSERT INTO " & tabella & " (ID, lungh, bRug, Di, ThetaH, mh) VALUES (" & ID & ", " & VirgPunto(mLungh.ToString) & ", " & mBrug & ", " & VirgPunto(mDi.ToString) & ", " & VirgPunto(mThetaH.ToString) & ", " & VirgPunto(mMh.ToString) & ")"
         cmd.CommandText = sq
         cmd.ExecuteNonQuery()
 
@@ -147,13 +147,13 @@ Public Class ClsTubo
         cmd.ExecuteNonQuery()
 
         If mBRhUte = 1 Then
-            cmd.CommandText = "UPDATE " & tabella & " SET Rh=" & mRh.ToString().VirgPunto() & " WHERE ID=" & ID
+            cmd.CommandText = "UPDATE " & tabella & " SET Rh=" & VirgPunto(mRh.ToString) & " WHERE ID=" & ID
             cmd.ExecuteNonQuery()
         End If
         ' Tables made before these columns existed get them added on the first failing update,
         ' then the update is retried.
         Try
-            cmd.CommandText = "UPDATE " & tabella & " SET PhOut=" & PhOut.ToString.VirgPunto() & ", IDtuboIn=" & IDtuboIn & " WHERE ID=" & ID
+            cmd.CommandText = "UPDATE " & tabella & " SET PhOut=" & VirgPunto(PhOut.ToString) & ", IDtuboIn=" & IDtuboIn & " WHERE ID=" & ID
             cmd.ExecuteNonQuery()
         Catch ex As Exception
             cmd.CommandText = "ALTER TABLE " & tabella & " ADD PhOut DOUBLE DEFAULT 0"
@@ -162,7 +162,7 @@ Public Class ClsTubo
             cmd.ExecuteNonQuery()
             cmd.CommandText = "UPDATE " & tabella & " SET PhOut=0, IDtuboIn=0"
             cmd.ExecuteNonQuery()
-            cmd.CommandText = "UPDATE " & tabella & " SET PhOut=" & PhOut.ToString.VirgPunto() & ", IDtuboIn=" & IDtuboIn & " WHERE ID=" & ID
+            cmd.CommandText = "UPDATE " & tabella & " SET PhOut=" & VirgPunto(PhOut.ToString) & ", IDtuboIn=" & IDtuboIn & " WHERE ID=" & ID
             cmd.ExecuteNonQuery()
 
         End Try
