@@ -15,12 +15,10 @@ Partial Public Class FrmDefPonte
     Private ponte As ClsPonteRD
 
     ''' <summary>
-    ''' Current version for undo and redo, read together with IDversMax below; both start at 0 until
-    ''' assigned.
+    ''' Current version for undo and redo, capped by IDversMax (FrmDefPonte.2.vb); it starts at 0
+    ''' until assigned.
     ''' </summary>
     Private IDvers As Integer
-
-    Private IDversMax As Integer
 
     Private grafica As clsGrafRD
     ''' <summary>
