@@ -5,6 +5,7 @@ Public NotInheritable Class ZenvozoIO
 
     Public Enum TipoConn
         OleDb = 1
+        Access = 1
         Sqlite = 2
     End Enum
 
