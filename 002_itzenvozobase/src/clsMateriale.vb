@@ -103,7 +103,7 @@ Public Class ClsMateriale
     Private Function Sh(ByVal x As Double) As Double
         Return (Math.Exp(x) - Math.Exp(-x)) / 2
     End Function
-    Public Function ResInterc(ByVal T As Double, ByVal fl As Integer, ByVal v As Byte) As Double
+    Public Function ResInterc(ByVal T As Double, ByVal fl As Integer, Optional ByVal v As Byte = 0) As Double
 
         Dim h_r, h_c As Double
         Dim bottleneck As Double = 1
