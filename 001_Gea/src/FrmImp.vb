@@ -1,5 +1,5 @@
 Imports it.zenvozo.base
-Imports MigraDoc.DocumentObjectModel
+Imports MigraDocCore.DocumentObjectModel
 Imports System.Data.SqlClient
 Imports System
 Imports System.Windows.Forms.DataVisualization.Charting

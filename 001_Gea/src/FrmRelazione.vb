@@ -1,7 +1,7 @@
-Imports MigraDoc.DocumentObjectModel
+Imports MigraDocCore.DocumentObjectModel
 Imports MigraDoc.RtfRendering
-Imports MigraDoc.DocumentObjectModel.Tables
-Imports MigraDoc.Rendering
+Imports MigraDocCore.DocumentObjectModel.Tables
+Imports MigraDocCore.Rendering
 Imports it.zenvozo.base
 Public Class FrmRelazione
     Inherits System.Windows.Forms.Form
@@ -38,7 +38,7 @@ Public Class FrmRelazione
         DefinisciPieDiPagina(doc)
         ' The preview is loaded from the DDL text of the document. The exports then take
         ' view.Document, so they reflect the last build.
-        view.Ddl = MigraDoc.DocumentObjectModel.IO.DdlWriter.WriteToString(doc)
+        view.Ddl = MigraDocCore.DocumentObjectModel.IO.DdlWriter.WriteToString(doc)
         view.Zoom = MigraDoc.Rendering.Forms.Zoom.FullPage
         ' The preview has no direct total shown in the label, so the code jumps to the last page,
         ' reads its number as the page count, then returns to page 1.
@@ -525,7 +525,7 @@ Public Class FrmRelazione
         Next
         Dim rg As Row
         rg = tbl.AddRow
-        Dim cl As MigraDoc.DocumentObjectModel.Tables.Cell
+        Dim cl As MigraDocCore.DocumentObjectModel.Tables.Cell
         cl = rg.Cells(1)
         cl.Format.Alignment = ParagraphAlignment.Right
         cl.Add(par)

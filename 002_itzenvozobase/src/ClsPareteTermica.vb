@@ -509,7 +509,9 @@ Public Class ClsPareteTermica
         ZenvozoGraf.Grafico(Nothing, Me, 10, 20, 10, 20, 1, sFile, 175, 175, 100)   'crea grafico e salva in file
         row.Cells(0).AddParagraph.Format.Alignment = MigraDocCore.DocumentObjectModel.ParagraphAlignment.Center
 
-        row.Cells(0).Elements.OfType(Of Paragraph).First.AddImage(sFile)
+        ' The port takes an image source, not a file name: ImageSharp's source reads the PNG.
+        MigraDocCore.DocumentObjectModel.MigraDoc.DocumentObjectModel.Shapes.ImageSource.ImageSourceImpl = New PdfSharpCore.Utils.ImageSharpImageSource(Of SixLabors.ImageSharp.PixelFormats.Rgba32)
+        row.Cells(0).Elements.OfType(Of Paragraph).First.AddImage(MigraDocCore.DocumentObjectModel.MigraDoc.DocumentObjectModel.Shapes.ImageSource.FromFile(sFile))
 
         Dim nrMatVuote As Integer = 0
         If Me.materiali.Count < rowNrImg Then
