@@ -194,7 +194,7 @@ Public NotInheritable Class ZenvozoAttiv
         If m < 10 Then strData += "0"
         strData += m & "-"
         If d < 10 Then strData += "0"
-        strData += d
+        strData &= d
         Return strData
     End Function
 
