@@ -224,10 +224,10 @@ Public Class ClsClimaOra
             Dim cmd As New OleDbCommand("SELECT * FROM datiOrari WHERE IDloc=" & mIDloc _
                     & " ORDER BY ora", conn)
             dtRead = cmd.ExecuteReader()
-            r = 0
+            r = 1
             While dtRead.Read()
-                ' At most mNt+1 rows are stored, from index 0; with fewer rows the remaining
-                ' entries keep their previous values.
+                ' At most mNt rows are stored, hour 1 of the year at index 1; with fewer rows the
+                ' remaining entries keep their previous values.
                 If r > mNt Then Exit While
                 mTeOra(r) = dtRead("temp")
                 mTeOraRif(r) = mTeOra(r)
@@ -278,7 +278,7 @@ Public Class ClsClimaOra
             Dim cmd As New OleDbCommand("SELECT * FROM datiOrari WHERE sigla=? ORDER BY mese,giorno,ora", conn)
             cmd.Parameters.AddWithValue("@sigla", If(sig, ""))
             dtRead = cmd.ExecuteReader()
-            r = 0
+            r = 1
             While dtRead.Read()
                 If r > mNt Then Exit While
                 mTeOra(r) = dtRead("temp")
