@@ -610,9 +610,9 @@ Public Class ClsFinestra
         If trasp(1).epsInt <= 0.8 Then c += 1
         For i As Integer = 2 To trasp.NrVetri
             If i = trasp.NrVetri Then
-                If trasp(1).epsEst <= 0.8 Then c += 1
+                If trasp(i).epsEst <= 0.8 Then c += 1
             Else
-                If trasp(1).epsInt <= 0.8 Or trasp(1).epsEst <= 0.8 Then c += 1
+                If trasp(i).epsInt <= 0.8 Or trasp(i).epsEst <= 0.8 Then c += 1
             End If
         Next
 
