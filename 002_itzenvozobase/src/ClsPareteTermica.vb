@@ -504,8 +504,8 @@ Public Class ClsPareteTermica
         'imposta grafico
         Dim sFile As String
         ' The image file is named by nrCalc, so calculations sharing a number overwrite the same
-        ' temp file.
-        sFile = My.Computer.FileSystem.SpecialDirectories.Temp & "\graf" & nrCalc & ".png"
+        ' temp file. GDI+ saves it, and under Mono takes no backslash as a separator.
+        sFile = Path.Combine(My.Computer.FileSystem.SpecialDirectories.Temp, "graf" & nrCalc & ".png")
         ZenvozoGraf.Grafico(Nothing, Me, 10, 20, 10, 20, 1, sFile, 175, 175, 100)   'crea grafico e salva in file
         row.Cells(0).AddParagraph.Format.Alignment = MigraDocCore.DocumentObjectModel.ParagraphAlignment.Center
 
