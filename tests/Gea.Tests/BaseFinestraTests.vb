@@ -1,0 +1,45 @@
+Public Class BaseFinestraTests
+    Private Shared Function Finestra(tipoDato As Byte) As ClsFinestra
+        Prepara()
+        Dim f As New ClsFinestra(New ClsClima With {.Sigla = "MI", .IDcomune = 1})
+        f.Tipo = 1 : f.Lw = 1.2 : f.Hw = 1.5 : f.Lg = 1.0 : f.Hg = 1.3
+        f.TipoDato = tipoDato
+        f.telaio.IndMat = 4 : f.telaio.TipoMat = 2 ' hard wood, Uf 2.0
+        f.NrVetri = 2
+        Return f
+    End Function
+
+    ' EN ISO 10077-1: Uw = (Ag·Ug + Af·Uf + lg·psi)/Aw = (1.3·1.8 + 0.5·2.0 + 4.6·0.06)/1.8 = 2.00889 (Ug of
+    ' 4-12-4 argon, eps 0.2, from table Ug; psi 0.06 wood, coated). Shutter: dR 0.12, Ushut = 1/(1/Uw + 0.12),
+    ' Uw,corr = 0.6·Ushut + 0.4·Uw = 1.77476.
+    <Fact>
+    Public Sub TrasmittanzaTabellata()
+        Dim f = Finestra(1)
+        f.IndSpess = 2 : f.IndGas = 1 : f.IndEps = 1
+        Assert.Equal(2.00889, f.U, 5)
+        f.oscur.TipoTapp = 1 : f.oscur.Perm = 2
+        f.CalcUcorr()
+        Assert.Equal(1.77476, f.Ucorr, 5)
+    End Sub
+
+    ' EN 673, 4-16-4 air, low-e 0.1 on face 3: hr = 4·sigma·283.15^3/(1/0.837 + 1/0.1 - 1) = 0.5050,
+    ' Gr = 10419, Pr = 0.711, Nu = 0.035·(Gr·Pr)^0.38 = 1.034, hg = 1.6133, Ug = 1/(0.17 + 0.008 + 1/2.1183)
+    ' = 1.53828. One coated gap face -> psi 0.08 (EN ISO 10077-1 Annex E, wood), Uw = 1.87098.
+    ' July solar gain on SE (Fw 0.87), 30 deg overhang Fov 0.75467, g = 0.7594 (EN 410, two clear panes):
+    ' 0.75467·0.7594·0.87·(1 - 0.5/1.8)·1.8 = 0.64816.
+    <Fact>
+    Public Sub VetrataCalcolataEApportiSolari()
+        Dim f = Finestra(0)
+        f.trasp.IntGas(1).IDgas = 1 : f.trasp.IntGas(1).Spess = 0.016
+        f.trasp(2).epsEst = 0.1
+        f.trasp.Incl = 90
+        Assert.Equal(1.53828, f.trasp.U, 5)
+        f.CalcPsi(0)
+        Assert.Equal(0.08, f.giuntoTrasp.psi)
+        f.CalcU()
+        Assert.Equal(1.87098, f.U, 5)
+        f(2) = 1
+        f.ombre.Ang(1, 2) = 30
+        Assert.Equal(0.64816, f.Asol(2, 7), 5)
+    End Sub
+End Class

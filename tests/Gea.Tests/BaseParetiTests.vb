@@ -1,0 +1,92 @@
+Imports MigraDocCore.DocumentObjectModel
+Imports MigraDocCore.DocumentObjectModel.Tables
+
+Public Class BaseParetiTests
+    ' 5 cm EPS (outside) on 20 cm brick.
+    Friend Shared Function Parete(orient As Integer) As ClsPareteTermica
+        Dim p As New ClsPareteTermica With {.Orient = orient}
+        p.materiali.Add(New ClsMateriale With {.cat = "ISO", .descr = "EPS", .Spess = 0.05, .Lambda = 0.035, .Rho = 25, .C = 1450})
+        p.materiali.Add(New ClsMateriale With {.cat = "MUR", .descr = "Mattone", .Spess = 0.2, .Lambda = 0.8, .Rho = 1800, .C = 840})
+        p.CalcTot()
+        p.CalcF()
+        Return p
+    End Function
+
+    ' EN ISO 6946: U = 1/(0.10 + 0.04 + 0.2/0.8 + 0.05/0.035) = 0.54988. EN ISO 13786 (T = 86400 s): brick
+    ' delta = 0.1206 m, xi = 1.658; EPS delta = 0.1630 m, xi = 0.307; Z = Zse·Z_EPS·Z_brick·Zsi, Yie = 1/|Z12|
+    ' with the summer Rse 0.074, Rsi 0.161; k1,2 = T/2pi·|(Z11,22 - 1)/Z12| with 0.04, 0.10.
+    <Fact>
+    Public Sub ParametriDinamiciIso13786()
+        Dim p = Parete(0)
+        Assert.Equal(0.54988, p.U, 5)
+        Assert.Equal(0.10239, p.Yie, 5)
+        Assert.Equal(75.808, p.ChiInt, 3)
+        Assert.Equal(10.165, p.ChiEst, 3)
+        Assert.True(p.Yie < p.U)
+    End Sub
+
+    ' The report section: drawing, layer table, and the totals table ending with U.
+    <Fact>
+    Public Sub ScriveSezioneParete()
+        Prepara()
+        Dim img = Path.Combine(Path.GetTempPath(), "graf91.png")
+        File.Delete(img)
+        Dim sec = New Document().AddSection()
+        Parete(1).ScriviPar(sec, 91)
+        Dim t = DirectCast(sec.Elements(4), Table)
+        Assert.Equal("0.541", DirectCast(DirectCast(t.Rows(3).Cells(1).Elements(0), Paragraph).Elements(0), Text).Content)
+        Assert.True(File.Exists(img))
+    End Sub
+
+    <Fact>
+    Public Sub FormColoriDaApplCol()
+        Prepara()
+        Using f As New Gea.FrmApriTubi
+            Assert.Equal(Drawing.Color.White, f.BackColor)
+            Assert.Equal(ZenvozoGraf.colGea, f.Controls("BtnApri").BackColor)
+        End Using
+    End Sub
+
+    ' UNI/TS 11300-1: Asol = alpha·Rse·U·A = 0.9·0.04·0.54096·10 = 0.19474 (U = 1/(0.17 + 1.67857)), shaded in July
+    ' on SE by a 30 deg overhang: Fov(45.47 N) = 0.74 + 0.02·1.467/2 = 0.75467. DM 26/6/2015, zone E, from 2021:
+    ' limit U 0.28, reference 0.26 -> reference Asol 0.9·0.04·0.26·10.
+    <Fact>
+    Public Sub PareteEstivaConOmbre()
+        Prepara()
+        Dim c As New ClsClima With {.Sigla = "MI", .IDcomune = 1}
+        Dim pl As New ClsPareteLeto(c, Parete(1))
+        pl(2) = 10
+        pl.SupEst.IndCol = 3
+        pl.Ombre.Ang(1, 2) = 30
+        pl.Ombre.CalcFshGl(1, 2, 7)
+        Assert.Equal(0.19474, pl.Asol(2), 5)
+        Assert.Equal(0.75467, pl.Ombre.FshGl(2, 7), 5)
+        ZenvozoRif.DefUrif(c.Zc, 0)
+        ZenvozoRif.DefUlim(c.Zc, c.Regione, 0)
+        Assert.Equal(0.0936, pl.AsolRif(2, 1), 9)
+        Assert.Equal({0.28, 1.8}, {ZenvozoRif.Ulim(1, 1), ZenvozoRif.Ulim(0, 3)}) ' Lombardia: windows 1.8
+    End Sub
+
+    ' EN ISO 13370, slab on ground, lambda 2 (sand): B' = 2·100/40 = 5, dt = 0.3 + 2/0.5 = 4.3 < B' ->
+    ' Ubf = 2·2/(5pi + 4.3)·ln(5pi/4.3 + 1) = 0.30738, Ls = 100·Ubf.
+    <Fact>
+    Public Sub DisperdimentoVersoTerreno()
+        Dim t As New ClsTerra(0)
+        t.Pavimento.Area = 100 : t.Pavimento.U = 0.5
+        t.Muri(0).P = 40 : t.Muri(0).Spess = 0.3
+        t.TipoTerr = 2
+        Assert.Equal(0.30738, t.Pavimento.Ub, 5)
+        Assert.Equal(30.738, t.Hg, 3)
+    End Sub
+
+    ' EN ISO 10456: lambda = lambdaD·exp(fT (T - 10))·exp(fpsi (psi(80 %) - psi(50 %))); brick (ft row 6):
+    ' fT 0.001, fpsi 10, sorption curve through 0.007 at 50 % and 0.0158 at 100 % gives 0.012022 at 80 %.
+    ' 0.8·e^0.01·e^(10·0.005022) = 0.84965.
+    <Fact>
+    Public Sub LambdaDiProgettoConUmidita()
+        Prepara()
+        Dim cd As New ClsCarDina With {.LambdaD = 0.8, .Tipo = 6, .Tprog = 20, .UrProg = 0.8}
+        Assert.Equal(0.001, cd.Ft)
+        Assert.Equal(0.84965, cd.LambdaP, 5)
+    End Sub
+End Class
