@@ -1262,6 +1262,7 @@ Public Class ClsFinestra
         Ff DOUBLE DEFAULT 0,
         U DOUBLE DEFAULT 0,
         eps DOUBLE DEFAULT 0,
+        g DOUBLE DEFAULT 0,
 
         tipoDato TINYINT DEFAULT 0,
         indSpess TINYINT DEFAULT 0,
