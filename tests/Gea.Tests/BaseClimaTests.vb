@@ -35,6 +35,7 @@ Public Class BaseClimaTests
         Prepara()
         Dim cs As New ClsCondSup(New ClsClima With {.Sigla = "MI", .IDcomune = 1}) With {.IndClass = 3}
         Assert.Equal(1341.25, cs.Pi(1), 6)
+        Assert.Equal(1341.25, New ClsCondInt With {.IndClass = 3}.Press(2.5, 620, 1), 6)
         Assert.Equal(0.69968, cs.FrsiMax80, 5)
         Assert.Equal(1, cs.IndMese80)
         Assert.Equal(0.83244, cs.ResMin80, 5)

@@ -1,3 +1,5 @@
+Imports System.Data.SQLite
+
 Public Class BaseFinestraTests
     Private Shared Function Finestra(tipoDato As Byte) As ClsFinestra
         Prepara()
@@ -41,5 +43,20 @@ Public Class BaseFinestraTests
         f(2) = 1
         f.ombre.Ang(1, 2) = 30
         Assert.Equal(0.64816, f.Asol(2, 7), 5)
+    End Sub
+
+    ' Saved into a new archive (the tables are made on the first save) and read back.
+    <Fact>
+    Public Sub SalvaInArchivioNuovo()
+        Dim f = Finestra(1)
+        f.IndSpess = 2 : f.IndGas = 1 : f.IndEps = 1
+        Using cn As New SQLiteConnection("Data Source=:memory:")
+            cn.Open()
+            f.Salva(cn, 1)
+            Dim g As New ClsFinestra(f.ombre.Clima)
+            g.Apri(cn, 1)
+            Assert.Equal(2.00889, g.U, 5)
+            Assert.Equal(1.8, g.trasp.U)
+        End Using
     End Sub
 End Class
