@@ -148,8 +148,8 @@ Public Class ClsScherm
         Catch
             mFshut = DR("rid")
         End Try
-        mTau = DR("tau")
-        mRho = DR("rho")
+        Tau = DR("tau")
+        Rho = DR("rho")
         ' A tipo 0 row stored with Fshut 0 is read as 1, the value meaning no reduction.
         If mTipo = 0 And mFshut = 0 Then
             mFshut = 1
@@ -308,8 +308,8 @@ Public Class ClsScherm
         Try
             ' Rows are bTrasm 1 to 3 and columns are tipo 0 to 3; anything out of range, including
             ' bTrasm 0, sets both tau and rho to 0.
-            mTau = mFattori(mBtrasm - 1, mTipo, 0)
-            mRho = mFattori(mBtrasm - 1, mTipo, 1)
+            Tau = mFattori(mBtrasm - 1, mTipo, 0)
+            Rho = mFattori(mBtrasm - 1, mTipo, 1)
         Catch
             mTau = 0
             mRho = 0
