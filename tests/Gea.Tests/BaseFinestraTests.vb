@@ -24,6 +24,17 @@ Public Class BaseFinestraTests
         Assert.Equal(1.77476, f.Ucorr, 5)
     End Sub
 
+    ' EN 13363-1, internal screen (tau 0.2, rho 0.4, alpha 0.4): g = 0.9·0.67 = 0.603, G = 1/(1/1.8 + 1/30),
+    ' gtot = g·(1 - g·rho - alpha·G/30) = 0.44390.
+    <Fact>
+    Public Sub SchermoInterno()
+        Dim f = Finestra(1)
+        f.IndSpess = 2 : f.IndGas = 1 : f.IndEps = 1
+        f.scherm.TipoCalc = 2 : f.scherm.Btrasm = 2 : f.scherm.Tipo = 1
+        f.CalcGglSh()
+        Assert.Equal(0.4439, f.GglSh, 4)
+    End Sub
+
     ' EN 673, 4-16-4 air, low-e 0.1 on face 3: hr = 4·sigma·283.15^3/(1/0.837 + 1/0.1 - 1) = 0.5050,
     ' Gr = 10419, Pr = 0.711, Nu = 0.035·(Gr·Pr)^0.38 = 1.034, hg = 1.6133, Ug = 1/(0.17 + 0.008 + 1/2.1183)
     ' = 1.53828. One coated gap face -> psi 0.08 (EN ISO 10077-1 Annex E, wood), Uw = 1.87098.
