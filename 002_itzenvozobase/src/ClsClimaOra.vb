@@ -39,6 +39,8 @@ Public Class ClsClimaOra
             Next
         Next
         mTeRm(0) = tm
+        ' Hour 0 is the last hour of the year before, as for mTeRm(0).
+        mTeOra(0) = mTeOra(mNt)
         ' Each hour weights the previous hour's temperature by 0.2 and the previous mean by
         ' 0.8: with mTeRm(i-1) = 10 and mTeOra(i-1) = 15 the result is 11.
         For i As Integer = 1 To mNt
