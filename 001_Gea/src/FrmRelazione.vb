@@ -218,7 +218,7 @@ Public Class FrmRelazione
             End If
         End If
         ' Sdiam is indexed by the 1-based diameter and material ids, shifted to 0-based.
-        riga.Cells(3).AddParagraph(Sdiam(tb.IDdiam - 1, tb.Bmat - 1))
+        If tb.IDdiam > 0 Then riga.Cells(3).AddParagraph(Sdiam(tb.IDdiam - 1, tb.Bmat - 1))
         riga.Cells(4).AddParagraph(tb.Di.ToString("0"))
         riga.Cells(5).AddParagraph(tb.ThetaH.ToString("0"))
         riga.Cells(6).AddParagraph(tb.Mh.ToString("0"))
