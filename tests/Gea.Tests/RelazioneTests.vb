@@ -9,10 +9,8 @@ Public Class RelazioneTests
     <Fact>
     Public Sub RelazionePdfRtf()
         Ambiente.Prepara()
-        Dim m = GetType(ClsProgGea).Assembly.GetType("Gea.ModGea") ' a Friend module
-        m.GetMethod("CaricaSdiam").Invoke(Nothing, Nothing)
-        Dim Prog As New ClsProgGea
-        m.GetField("Prog").SetValue(Nothing, Prog)
+        CaricaSdiam()
+        Prog = New ClsProgGea
         Dim imp As New ClsImpRad With {.Descr = "Pavimento", .R0 = 0.15, .Ru = 1.5, .ThetaIh = 20, .ThetaUh = 10}
         imp.Tubo.Di = 16
         Dim cv As New ClsCurva With {.Interasse = 150, .SpessB = 0.01, .RlambdaB = 0.05}

@@ -1,4 +1,5 @@
 Imports System.Reflection
+Imports System.Runtime.CompilerServices
 Imports System.Runtime.InteropServices
 
 <Assembly: AssemblyTitle("Gea")>
@@ -9,3 +10,4 @@ Imports System.Runtime.InteropServices
 <Assembly: ComVisible(False)>
 <Assembly: AssemblyVersion("2.8.0.0")>
 <Assembly: AssemblyFileVersion("2.8.0.0")>
+<Assembly: InternalsVisibleTo("Gea.Tests")>
