@@ -3,8 +3,8 @@ CREATE TABLE diametri (ID INTEGER NOT NULL DEFAULT 0, DN TEXT COLLATE NOCASE, di
 INSERT INTO diametri VALUES (1,'16x2','Ø12'),(2,'18x2','Ø14'),(3,'26x3','Ø20'),(4,'32x3','Ø26'),(5,'40x3.5','Ø33'),
 (6,'50x4','Ø42'),(7,'63x4.5','Ø54'),(8,'75x8.4','Ø58'),(9,'75x6.8','Ø61'),(10,'110x10','Ø90');
 CREATE TABLE catPL (ID INTEGER NOT NULL DEFAULT 0, cat TEXT COLLATE NOCASE, descr TEXT COLLATE NOCASE);
-INSERT INTO catPL VALUES (1,'000','Tutte le categorie'),(2,'001','Curve'),(3,'002','Diramazioni e confluenze'),
-(4,'003','Variazioni di sezione'),(5,'004','Valvole');
+INSERT INTO catPL VALUES (1,'001','Curve'),(2,'002','Diramazioni e confluenze'),(3,'003','Variazioni di sezione'),
+(4,'004','Valvole');
 CREATE TABLE perditeLoc (ID INTEGER NOT NULL DEFAULT 0, nr INTEGER NOT NULL DEFAULT 0, cat TEXT COLLATE NOCASE,
 descr TEXT COLLATE NOCASE, K DOUBLE NOT NULL DEFAULT 0, Ph DOUBLE NOT NULL DEFAULT 0);
 INSERT INTO perditeLoc (ID,cat,descr,K) VALUES (1,'001','Curva stretta a 90° (r/d = 1,5)',1.0),
