@@ -274,7 +274,7 @@ Public Class ClsPerditeLoc
     Public Sub Apri(ByVal dr As IDataReader)
         Descr = dr("descr").ToString
         Try
-            Cat = CByte(dr("cat"))
+            Cat = CByte(dr("cat")).ToString("000")
         Catch ex As Exception
         End Try
         ' This writes the backing fields directly, so the K setter does not clear Ph. If reading K
