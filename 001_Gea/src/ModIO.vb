@@ -124,11 +124,11 @@ Module ModIO
         With grd.Rows(IndRiga - 1)
             .HeaderCell.Value = IndTubo.ToString
             .Cells("ColDescr").Value = tu.Descr
-            ' Any Brug other than 1 shows as media.
+            ' Any Brug other than 1 shows as bassa.
             If tu.Brug = 1 Then
-                .Cells("ColBrug").Value = "bassa"
-            Else
                 .Cells("ColBrug").Value = "media"
+            Else
+                .Cells("ColBrug").Value = "bassa"
             End If
 
             di = tu.Di
