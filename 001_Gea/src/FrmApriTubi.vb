@@ -33,7 +33,7 @@ Public Class FrmApriTubi
     End Sub
 
     Private Sub BtnApri_Click(sender As Object, e As EventArgs) Handles BtnApri.Click
-        ' The form is hidden rather than closed, so the ticked rows stay readable.
-        Me.Hide()
+        ' Closing a modal form hides it without disposing, so the ticked rows stay readable.
+        Me.Close()
     End Sub
 End Class
