@@ -328,7 +328,7 @@ Public Class ClsProgGea
    ''' 400 and ThetaH (4000 + 10800) / 400 = 37.
    ''' </summary>
    Public Sub CalcTubi(Index As Integer)
-      If Index >= Collettori.Count Then
+      If Index > Collettori.Count Then
          Dim trO As ClsTubo = Tratti(Index - 1)
          Dim Ph As Double = 0
          Dim Mh As Double = 0

@@ -366,8 +366,9 @@ Public Class FrmTubi
                     If IDtratto <= Prog.Collettori.Count Then Exit Sub
                     If MessageBox.Show("Eliminare il tratto " & CStr(IDtratto) & "?", "Elimina", MessageBoxButtons.YesNo) = Windows.Forms.DialogResult.No Then Exit Sub
                     Dim id As Integer
-                    ' Memorizza la tubazione in ingresso per aggiornarla dopo
-                    id = Prog.Tratti(IDtratto - Prog.Collettori.Count).IDtuboIn - 1
+                    ' Memorizza la tubazione in ingresso per aggiornarla dopo (scala se segue il tratto eliminato)
+                    id = Prog.Tratti(IDtratto - 1).IDtuboIn
+                    If id > IDtratto Then id -= 1
                     ' Elimina il tubo dalla collezione e dalla griglia
                     Prog.ElimTubo(IDtratto)
                     ' CboTratti items follow Prog.Tratti in order, so item IDtratto - 1 is the
@@ -471,8 +472,9 @@ Public Class FrmTubi
             Case "ColIDtuboIn"
                 ' Tubazione in ingresso
                 Try
-                    ' Tiene conto dei collettori
+                    ' Tiene conto dei collettori e del tratto corrente, assente dalla lista dei tratti
                     T.IDtuboIn = Prog.Collettori.Count + CType(bCella, DataGridViewComboBoxCell).Items.IndexOf(bCella.Value) + 1
+                    If T.IDtuboIn >= IDtratto And IDtratto > Prog.Collettori.Count Then T.IDtuboIn += 1
                 Catch ex As Exception
 
                 End Try
@@ -501,6 +503,7 @@ Public Class FrmTubi
         AggIdTratti()
         GrdTratti.Rows.Add()
         CaricaTratto(GrdTratti.Rows.Count, GrdTratti.Rows.Count - 1)
+        CboTratti.Items.Add(T.Descr)
         ' Stops before the new last row, since a section is never listed as its own inbound
         ' section.
         For i = 0 To GrdTratti.Rows.Count - 2
@@ -598,7 +601,7 @@ Public Class FrmTubi
                 ' Lo aggiunge al progetto
                 Prog.Tubi.Add(T)
                 GrdTubi.Rows.Add()
-                CaricaTubo(GrdTubi, i, Prog.Tubi.Count, T)
+                CaricaTubo(GrdTubi, Prog.Tubi.Count, Prog.Tubi.Count, T)
                 ' Aggiorna tutte le combo
                 For R2 = 0 To GrdTratti.Rows.Count - 1
                     ' Keeps every section's pipe combo in the same order as Prog.Tubi, which the
@@ -646,10 +649,10 @@ Public Class FrmTubi
 
 
         Prog.EliminaTubo(IDtubo)
-        CaricaTratti()
         For Each R In GrdTratti.Rows
             CType(R.Cells("ColIDtuboProg"), DataGridViewComboBoxCell).Items.RemoveAt(IDtubo - 1)
         Next
+        CaricaTratti()
 
     End Sub
 
