@@ -239,6 +239,8 @@ Public Class ClsProgGea
       End While
       rId.Close()
       ' Any early Exit Sub above skips this, and the loaded values stay uncalculated.
+      ' The rooms were read before their least favoured one is marked (BrifH).
+      IDlocSfavH = mIdLocSfavH
       Calcola()
    End Sub
 
