@@ -33,10 +33,9 @@ Public Class FrmMainGea
 
         ' Apre un file
         If Command() <> "" Then
-            ' Reads the four characters before the last one, so a quoted path such as "C:\a.gea"
-            ' matches on .gea before its closing quote.
-            If Command().Substring(Command().Length - 5, 4) = ".gea" Then
-                sFile = Command()
+            ' A path with spaces comes quoted; the quotes are no part of the file name.
+            If Command().Trim(""""c).EndsWith(".gea") Then
+                sFile = Command().Trim(""""c)
                 ApriProg()
                 PulisciForm(True)
                 Me.Text = "GEA - " & sFile
