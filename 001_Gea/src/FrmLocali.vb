@@ -632,7 +632,6 @@ Public Class FrmLocali
                 Locale.PhiH = Val(VirgPunto(ws.Range("D" & i).Value.ToString))
                 Locale.TsetH = Val(VirgPunto(ws.Range("E" & i).Value.ToString))
                 Prog.Locali.Add(Locale)
-                i += 1
 
 
                 If descr <> "" Then
@@ -650,6 +649,8 @@ Public Class FrmLocali
             Catch ex As Exception
 
             End Try
+            ' Past the row also when an empty C, D or E cell made it throw: that room is left out.
+            i += 1
         End While
 
         wb.Close()
