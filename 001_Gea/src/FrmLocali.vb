@@ -603,6 +603,8 @@ Public Class FrmLocali
 
             End Try
         End While
+        ' The manifolds read get their runs, as with BtnAddGruppo.
+        Prog.AggiungiGruppi(i - 2)
 
         ws = wb.Worksheets(2)
         i = 2
