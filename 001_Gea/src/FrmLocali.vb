@@ -14,7 +14,8 @@ Public Class FrmLocali
         Inizializza(Me)
     End Sub
 
-    Private Sub FrmRadSoft_Activated(sender As Object, e As EventArgs) Handles MyBase.Activated
+    ' Also on VisibleChanged: Mono activates an MDI child only on its first show, not when it is shown again.
+    Private Sub FrmRadSoft_Activated(sender As Object, e As EventArgs) Handles MyBase.Activated, MyBase.VisibleChanged
         ''Inizializza gli items di CboImp e CboCurva
         CboImp.Items.Clear()
         CboCurva.Items.Clear()
@@ -397,7 +398,8 @@ Public Class FrmLocali
                     ' removed number are decremented so they again match list positions.
                     For i As Integer = 0 To GrdLocali.Rows.Count - 1
                         If GrdLocali.Rows(i).HeaderCell.Value > IndLoc Then
-                            GrdLocali.Rows(i).HeaderCell.Value -= 1
+                            ' As text: Mono's row header cell takes only a String.
+                            GrdLocali.Rows(i).HeaderCell.Value = (GrdLocali.Rows(i).HeaderCell.Value - 1).ToString
                         End If
                     Next
                     Carica()
