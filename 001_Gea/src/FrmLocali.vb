@@ -393,6 +393,8 @@ Public Class FrmLocali
                     ' Rooms are removed by list position, and the header is read before removal.
                     Prog.CalcCollettore(Loc.IDcoll)
                     Prog.Locali.RemoveAt(IndLoc - 1)
+                    ' A worst room after it moves down one place with it.
+                    If Prog.IDlocSfavH > IndLoc Then Prog.IDlocSfavH -= 1
                     GrdLocali.Rows.RemoveAt(e.RowIndex)
                     ' Removing a room shifts later rooms down by one. The headers above the
                     ' removed number are decremented so they again match list positions.
