@@ -74,6 +74,8 @@ Public Class ClsLocale
         Dim b As New ClsLocale
 
         b.Descr = Descr
+        ' The circuit goes first, so that the setters below compute its flow.
+        b.circuito = circuito.Clone
         b.Area = mArea
         b.AreaPass = mAreaPass
         b.PhiH = mPhiH
@@ -85,7 +87,6 @@ Public Class ClsLocale
         b.ThetaVh = mThetaVh
         b.SigmaH = mSigmaH
         b.Ncirc = mNcirc
-        b.circuito = circuito.Clone
         ' MhUp is copied only when the user entered it. Setting it marks the flow as user-entered,
         ' and a derived flow is recomputed anyway.
         If mBMhUpUte = 1 Then
