@@ -14,7 +14,8 @@ Public Class FrmLocali
         Inizializza(Me)
     End Sub
 
-    Private Sub FrmRadSoft_Activated(sender As Object, e As EventArgs) Handles MyBase.Activated
+    ' Also on VisibleChanged: Mono activates an MDI child only on its first show, not when it is shown again.
+    Private Sub FrmRadSoft_Activated(sender As Object, e As EventArgs) Handles MyBase.Activated, MyBase.VisibleChanged
         ''Inizializza gli items di CboImp e CboCurva
         CboImp.Items.Clear()
         CboCurva.Items.Clear()
@@ -392,12 +393,15 @@ Public Class FrmLocali
                     ' Rooms are removed by list position, and the header is read before removal.
                     Prog.CalcCollettore(Loc.IDcoll)
                     Prog.Locali.RemoveAt(IndLoc - 1)
+                    ' A worst room after it moves down one place with it.
+                    If Prog.IDlocSfavH > IndLoc Then Prog.IDlocSfavH -= 1
                     GrdLocali.Rows.RemoveAt(e.RowIndex)
                     ' Removing a room shifts later rooms down by one. The headers above the
                     ' removed number are decremented so they again match list positions.
                     For i As Integer = 0 To GrdLocali.Rows.Count - 1
                         If GrdLocali.Rows(i).HeaderCell.Value > IndLoc Then
-                            GrdLocali.Rows(i).HeaderCell.Value -= 1
+                            ' As text: Mono's row header cell takes only a String.
+                            GrdLocali.Rows(i).HeaderCell.Value = (GrdLocali.Rows(i).HeaderCell.Value - 1).ToString
                         End If
                     Next
                     Carica()
@@ -603,6 +607,8 @@ Public Class FrmLocali
 
             End Try
         End While
+        ' The manifolds read get their runs, as with BtnAddGruppo.
+        Prog.AggiungiGruppi(i - 2)
 
         ws = wb.Worksheets(2)
         i = 2
@@ -632,7 +638,6 @@ Public Class FrmLocali
                 Locale.PhiH = Val(VirgPunto(ws.Range("D" & i).Value.ToString))
                 Locale.TsetH = Val(VirgPunto(ws.Range("E" & i).Value.ToString))
                 Prog.Locali.Add(Locale)
-                i += 1
 
 
                 If descr <> "" Then
@@ -650,6 +655,8 @@ Public Class FrmLocali
             Catch ex As Exception
 
             End Try
+            ' Past the row also when an empty C, D or E cell made it throw: that room is left out.
+            i += 1
         End While
 
         wb.Close()
