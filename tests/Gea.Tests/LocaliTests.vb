@@ -4,14 +4,11 @@ Imports System.Windows.Forms
 Imports Gea
 
 Public Class LocaliTests
-    ' ModGea.Prog, the open project (the module is Friend).
-    Private Shared ReadOnly CampoProg As FieldInfo = GetType(FrmLocali).Assembly.GetType("Gea.ModGea").GetField("Prog")
-
     ' A project with one radiant system of one curve: q = 6.4 W/m²K · Δθ, pipe Di 12 mm.
     Private Shared Function NuovoProg() As ClsProgGea
         Prepara()
         Dim p As New ClsProgGea
-        CampoProg.SetValue(Nothing, p)
+        Prog = p
         Dim imp As New ClsImpRad With {.Descr = "Massetto", .R0 = 0.2, .Ru = 1.2, .ThetaIh = 20, .ThetaUh = 12}
         imp.Tubo.Di = 12
         Dim cu As New ClsCurva With {.Interasse = 150, .RlambdaB = 0.05}

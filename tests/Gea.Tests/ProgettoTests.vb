@@ -107,7 +107,7 @@ Public Class ProgettoTests
         Assert.Equal("Ø90", Sdiam(9, 1))
         Dim cbo As New ComboBox
         CaricaCatPl(cbo)
-        Assert.Equal("001 - Curve", cbo.Items(1))
+        Assert.Equal("001 - Curve", cbo.Items(0))
         Assert.Equal("kg/m³", ZenvozoIO.dsZenvozo.Tables("legenda").Rows(1)("Unità di misura"))
         Dim grd As New DataGridView With {.AllowUserToAddRows = False}, lbl As New Label, btn As New Button
         For i = 0 To 9
