@@ -40,10 +40,9 @@ Public Class FrmApriImp
             With GrdImp.Rows(GrdImp.Rows.Count - 1)
                 ' The row header holds the record ID, and GrdImp_CellClick reads it back from
                 ' here.
-                .HeaderCell.Value = CInt(rd("ID"))
+                .HeaderCell.Value = rd("ID").ToString
                 .Cells(0).Value = rd("descr").ToString
-                ' Stored in metres, shown in millimetres: 0.016 becomes 16 under the N0 format.
-                .Cells(1).Value = CDbl(rd("spess")) * 1000
+                .Cells(1).Value = CDbl(rd("Di"))
                 .Cells(2).Value = CDbl(rd("R0"))
                 .Cells(3).Value = CDbl(rd("Ru"))
                 .Cells(4).Value = "Elimina"
@@ -57,7 +56,7 @@ Public Class FrmApriImp
 
     Private Sub BtnAnnulla_Click(sender As Object, e As EventArgs) Handles BtnAnnulla.Click
         IDimp = 0
-        Me.Hide()
+        Me.Close()
     End Sub
 
     Private Sub GrdImp_CellContentClick(sender As Object, e As DataGridViewCellEventArgs) Handles GrdImp.CellContentClick
@@ -94,7 +93,7 @@ Public Class FrmApriImp
                     End Try
                 End If
             Case 5 'Select
-                Me.Hide()
+                Me.Close()
         End Select
 
     End Sub

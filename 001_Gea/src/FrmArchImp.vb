@@ -436,6 +436,12 @@ Public Class FrmArchImp
             Dim comm As New SQLiteCommand("DELETE FROM impRad WHERE ID=@ID", ZenvozoIO.connUte)
             comm.Parameters.AddWithValue("@ID", ID)
             comm.ExecuteNonQuery()
+            ' Its curves, points and section go too, as in FrmApriImp: left behind, they would join the next
+            ' system saved under the same ID.
+            For Each tabella In {"curve", "punti", "ponti"}
+                comm.CommandText = "DELETE FROM " & tabella & " WHERE IDimp=@ID"
+                comm.ExecuteNonQuery()
+            Next
             GrdImp.Rows.RemoveAt(e.RowIndex)
             ' The deleted system is replaced by an empty one, so CaricaImp clears the edit panel.
             impianto = New ClsImpRad
