@@ -811,7 +811,6 @@ Partial Class FrmRis
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.AutoScroll = True
-        Me.AutoSize = True
         Me.ClientSize = New System.Drawing.Size(1208, 769)
         Me.ControlBox = False
         Me.Controls.Add(Me.BtnImp)
