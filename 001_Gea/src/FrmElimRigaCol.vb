@@ -15,13 +15,13 @@ Public Class FrmElimRigaCol
 
     Private Sub BtnAnnulla_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnAnnulla.Click
         Belim = 0
-        Me.Hide()
+        Me.Close()
     End Sub
 
     Private Sub BtnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnOK.Click
-        ' Hide rather than close, so the caller can still read Belim. OK leaves Belim as the last
-        ' checked radio button set it.
-        Me.Hide()
+        ' Closing a modal dialog only hides it, so the caller can still read Belim. OK leaves Belim
+        ' as the last checked radio button set it.
+        Me.Close()
     End Sub
 
     Private Sub RbtElim_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RbtElimRiga.CheckedChanged, RbtElimCol.CheckedChanged

@@ -4,7 +4,7 @@ Imports it.zenvozo.base.ZenvozoForm
 Public Class FrmIter
     Public bProg As Byte = 0
     Public ponte As ClsPonteRD
-    Private Sub FrmIter_Activated(sender As Object, e As System.EventArgs) Handles Me.Activated
+    Private Sub FrmIter_Activated(sender As Object, e As System.EventArgs) Handles Me.Activated, Me.VisibleChanged
         Carica()
     End Sub
 
@@ -46,9 +46,9 @@ Public Class FrmIter
     End Sub
 
     Private Sub BtnOK_Click(sender As System.Object, e As System.EventArgs) Handles BtnOK.Click
-        ' Hides rather than closes, so the instance stays usable; rows are rebuilt on each
-        ' activation.
-        Me.Hide()
+        ' Closing a modal dialog only hides it, so the instance stays usable; rows are rebuilt
+        ' each time it is shown.
+        Me.Close()
     End Sub
 
     Private Sub FrmIter_Load(sender As System.Object, e As EventArgs) Handles Me.Load
