@@ -161,23 +161,23 @@ Public Class ClsPonteRD
 
         ' The side whose Bint is 2 is treated as the inner one. Its solver flux feeds mFlInt*, the
         ' other side's flux with the sign flipped feeds mFlEst*, and the temperature difference is
-        ' inner minus outer. Both halves share flux and temperature difference; they differ only
-        ' in area and in the U of mSolSx or mSolDx.
+        ' inner minus outer. The first half takes the flux through the side's vertical steps
+        ' (FlPar), the second the flux through its horizontal steps (FlSol).
         If cli.Bint(0) = 2 Then
             'interno sx
-            mFlEst1 = New ClsFlusso(cli.Temper(0) - cli.Temper(1), -elFin.FlSol(1), mAreaEst1, mSolSx.U, 1, 0, 0)
+            mFlEst1 = New ClsFlusso(cli.Temper(0) - cli.Temper(1), -elFin.FlPar(1), mAreaEst1, mSolSx.U, 1, 0, 0)
             mFlEst2 = New ClsFlusso(cli.Temper(0) - cli.Temper(1), -elFin.FlSol(1), mAreaEst2, mSolDx.U, 1, 0, 0)
 
             'interno dx
-            mFlInt1 = New ClsFlusso(cli.Temper(0) - cli.Temper(1), elFin.FlSol(0), mAreaInt1, mSolSx.U, 1, 0, 0)
+            mFlInt1 = New ClsFlusso(cli.Temper(0) - cli.Temper(1), elFin.FlPar(0), mAreaInt1, mSolSx.U, 1, 0, 0)
             mFlInt2 = New ClsFlusso(cli.Temper(0) - cli.Temper(1), elFin.FlSol(0), mAreaInt2, mSolDx.U, 1, 0, 0)
         Else
             'interno sx
-            mFlInt1 = New ClsFlusso(cli.Temper(1) - cli.Temper(0), elFin.FlSol(1), mAreaInt1, mSolSx.U, 1, 0, 0)
+            mFlInt1 = New ClsFlusso(cli.Temper(1) - cli.Temper(0), elFin.FlPar(1), mAreaInt1, mSolSx.U, 1, 0, 0)
             mFlInt2 = New ClsFlusso(cli.Temper(1) - cli.Temper(0), elFin.FlSol(1), mAreaInt2, mSolDx.U, 1, 0, 0)
 
             'interno dx
-            mFlEst1 = New ClsFlusso(cli.Temper(1) - cli.Temper(0), -elFin.FlSol(0), mAreaEst1, mSolSx.U, 1, 0, 0)
+            mFlEst1 = New ClsFlusso(cli.Temper(1) - cli.Temper(0), -elFin.FlPar(0), mAreaEst1, mSolSx.U, 1, 0, 0)
             mFlEst2 = New ClsFlusso(cli.Temper(1) - cli.Temper(0), -elFin.FlSol(0), mAreaEst2, mSolDx.U, 1, 0, 0)
         End If
 
@@ -2462,9 +2462,13 @@ Public Class ClsPonteRD
             P.nodo = Me.nodo.Clone
             P.cli = Me.cli.Clone
 
-            ' Going through the setter means that with 1 the clone's RsiOa and RsiOb become its
-            ' RsiV.
+            ' The surface resistances follow Bpianta, whose setter with 1 gives RsiOa and RsiOb
+            ' the value of RsiV.
             P.Bpianta = mBpianta
+            P.Rse = Rse
+            P.RsiV = RsiV
+            P.RsiOa = RsiOa
+            P.RsiOb = RsiOb
             P.DefRs()
 
             P.Bcond = mBcond
