@@ -349,13 +349,13 @@ Partial Public Class FrmDefPonte
     End Sub
     Private Sub Redo()
         IDvers += 1
-        ponte = ponti(IDvers - 1).Clone
+        ponte = ponti(IDvers).Clone
         impianto.Ponte = ponte
         grafica = New clsGrafRD(ponte)
         Aggiorna()
 
         BtnUndo.Enabled = True
-        If IDvers = ponti.Count Then BtnRedo.Enabled = False
+        If IDvers = ponti.Count - 1 Then BtnRedo.Enabled = False
     End Sub
 
     Private Sub BtnInfo_Click(sender As Object, e As EventArgs)
