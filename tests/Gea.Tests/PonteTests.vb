@@ -1,0 +1,102 @@
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports Gea
+
+Public Class PonteTests
+    ' The section as FrmDefPonte builds it on the default bridge (3 columns x 4 layers): screed from
+    ' the catalogue in layers 1-3 around an empty middle cell (the pipe), EPS in layer 4.
+    Private Shared Function Impianto(Optional tubo As Boolean = True) As ClsImpRad
+        Prepara()
+        Dim imp As New ClsImpRad
+        imp.Tubo.Di = 20
+        Dim massetto As New ClsMateriale, eps As New ClsMateriale
+        massetto.Apri(ZenvozoIO.conn, "materiali", 3, 0, 0, "10351p2", "")
+        eps.Apri(ZenvozoIO.conn, "materiali", 6, 0, 0, "10351p2", "")
+        For x = 1 To 3
+            For y = 1 To 3
+                If x <> 2 Or y <> 2 Or Not tubo Then imp.Ponte.Mtrl(x, y) = massetto
+            Next
+            imp.Ponte.Mtrl(x, 4) = eps
+        Next
+        imp.Ponte.SolDx.materiali(3).Spess = 0.03
+        imp.Ponte.SolSx.materiali(3).Spess = 0.03
+        Agg(imp)
+        Return imp
+    End Function
+
+    ' FrmDefPonte.AggPonte without the drawing.
+    Private Shared Sub Agg(imp As ClsImpRad)
+        imp.Ponte.CalcLungh()
+        imp.Ponte.CalcR()
+        imp.Ponte.SetMatNulli()
+        imp.PonteToImp()
+    End Sub
+
+    ' "Calcola punti" on a curve of two water temperatures, then the iterations screen.
+    <Fact>
+    Public Sub CalcolaPuntiCurva()
+        Dim imp = Impianto()
+        Dim p = imp.Ponte
+        ' BtnLq: the pipe cell becomes the square of the pipe's perimeter.
+        Dim i = imp.IndTuboPonteI, j = imp.IndTuboPonteJ
+        p.ParInf.materiali(j).Spess = imp.Tubo.Lq : p.ParSup.materiali(j).Spess = imp.Tubo.Lq
+        p.SolSx.materiali(i).Spess = imp.Tubo.Lq : p.SolDx.materiali(i).Spess = imp.Tubo.Lq
+        Dim c As New ClsCurva With {.SpessB = 0.02, .RlambdaB = 0.05, .Interasse = 150}
+        imp.CurveH.Add(c)
+        For Each tw In {35, 45}
+            c.Punti.Add(New ClsPunto With {.Tw = tw, .DeltaT = tw - 20})
+        Next
+        For k = 1 To 2
+            imp.PuntoToPonte(1, k)
+            Agg(imp)
+            Assert.Equal({-1, -1, -1}, p.VerificaPonte())
+            p.Calcola()
+            imp.PonteToPunto(1, k)
+            ' The room side gives off h(Ts - 20) at each point of the surface, h = 1/RsiOa.
+            Dim h = 1 / p.RsiOa, pt = c.Punti(k - 1)
+            Assert.InRange(pt.Q, h * (p.TempSupMin(1) - 20), h * (pt.TsupMax - 20))
+            Assert.InRange(pt.TsupMax, 21, pt.Tw)
+            Assert.True(pt.Qu > 0)
+        Next
+        Assert.True(c.Punti(1).Q > c.Punti(0).Q)
+        Assert.True(c.Punti(1).TsupMax > c.Punti(0).TsupMax)
+
+        Dim f As New FrmIter With {.ponte = p}
+        f.Show()
+        Dim g = CType(f.Controls("grdIter"), DataGridView)
+        Assert.Equal(p.risIter.Count, g.Rows.Count)
+        Assert.Equal(p.risIter(0)(0).ToString, CStr(g.Rows(0).Cells(0).Value))
+        f.Close()
+    End Sub
+
+    ' The empty cell that solids close on three sides or more is the pipe, a cavity; an empty cell
+    ' open to the room joins the room; with no cavity the calculation is refused (code 6).
+    <Fact>
+    Public Sub CavitaTubo()
+        Dim imp = Impianto()
+        Assert.Equal(1, imp.Ponte.Ncav)
+        Assert.Equal(-10, imp.Ponte.nodo.mat(1)(1).Lambda)
+        Assert.Equal(1, imp.IndTuboPonteI)
+        imp.Ponte.nodo.mat(0)(0).Annulla()
+        Agg(imp)
+        Assert.Equal(-2, imp.Ponte.nodo.mat(0)(0).Lambda)
+        Assert.Equal(1, imp.Ponte.Ncav)
+        imp = Impianto(False)
+        Assert.Equal(6, imp.Ponte.VerificaPonte()(0))
+        Assert.Equal(-1, imp.IndTuboPonteI)
+    End Sub
+
+    ' Undo then Redo in FrmDefPonte brings back the edit.
+    <Fact>
+    Public Sub AnnullaRipristina()
+        Prepara()
+        Dim f As New FrmDefPonte With {.impianto = New ClsImpRad}
+        f.Carica()
+        f.Controls.Find("TxtRse", True)(0).Text = "0.05"
+        For Each m In {"Undo", "Redo"}
+            GetType(FrmDefPonte).GetMethod(m, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, Nothing)
+            Assert.Equal(If(m = "Undo", 0.04, 0.05), f.impianto.Ponte.Rse)
+        Next
+        f.Dispose()
+    End Sub
+End Class
