@@ -239,6 +239,8 @@ Public Class ClsProgGea
       End While
       rId.Close()
       ' Any early Exit Sub above skips this, and the loaded values stay uncalculated.
+      ' The rooms were read before their least favoured one is marked (BrifH).
+      IDlocSfavH = mIdLocSfavH
       Calcola()
    End Sub
 
@@ -328,7 +330,7 @@ Public Class ClsProgGea
    ''' 400 and ThetaH (4000 + 10800) / 400 = 37.
    ''' </summary>
    Public Sub CalcTubi(Index As Integer)
-      If Index >= Collettori.Count Then
+      If Index > Collettori.Count Then
          Dim trO As ClsTubo = Tratti(Index - 1)
          Dim Ph As Double = 0
          Dim Mh As Double = 0
