@@ -535,9 +535,10 @@ Partial Public Class FrmDefPonte
 #Region "Control"
     ''' <summary>
     ''' Activation rebuilds everything from impianto. Carica clears ponti and resets IDvers, the
-    ''' undo buttons, the selection graphics and the zoom.
+    ''' undo buttons, the selection graphics and the zoom. Also on VisibleChanged: Mono activates an
+    ''' MDI child only on its first show, not when it is shown again.
     ''' </summary>
-    Private Sub FrmDepPonte_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Activated
+    Private Sub FrmDepPonte_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Activated, Me.VisibleChanged
         Carica()
     End Sub
 

@@ -588,9 +588,9 @@ Public Class FrmRis
     End Sub
 
     Private Sub BtnBack_Click(sender As Object, e As EventArgs) Handles BtnBack.Click
-        ' The form is hidden, not closed, so this instance keeps ponte. Showing it again raises
-        ' Activated, which redraws everything.
-        Me.Hide()
+        ' Closed, so the next showing is a new instance, whose Activated draws the results of the
+        ' ponte it is given (Mono activates an MDI child only on its first show).
+        Me.Close()
         FrmDefPonte.Show()
     End Sub
 
@@ -607,7 +607,7 @@ Public Class FrmRis
     End Sub
 
     Private Sub BtnImp_Click(sender As Object, e As EventArgs) Handles BtnImp.Click
-        Me.Hide()
+        Me.Close()
         FrmArchImp.Show()
     End Sub
 End Class
