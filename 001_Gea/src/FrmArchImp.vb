@@ -124,9 +124,10 @@ Public Class FrmArchImp
     End Sub
 
     ''' <summary>
-    ''' Reloads the list every time the form gets focus, including on return from FrmDefPonte.
+    ''' Reloads the list every time the form gets focus or is shown again (Mono activates an MDI child
+    ''' only on its first show), including on return from FrmDefPonte.
     ''' </summary>
-    Private Sub FrmImp_Activated(sender As Object, e As EventArgs) Handles Me.Activated
+    Private Sub FrmImp_Activated(sender As Object, e As EventArgs) Handles Me.Activated, Me.VisibleChanged
         Carica()
     End Sub
 

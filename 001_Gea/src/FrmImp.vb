@@ -68,7 +68,8 @@ Public Class FrmImp
 
         DisegnaCurve()
     End Sub
-    Private Sub FrmImp_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Activated
+    ' Also on VisibleChanged: Mono activates an MDI child only on its first show, not when it is shown again.
+    Private Sub FrmImp_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Activated, Me.VisibleChanged
         ' Every activation rebuilds the systems grid and drops the current selection.
         Carica()
     End Sub

@@ -674,9 +674,10 @@ Public Class FrmRelazione
 
     End Sub
 
-    Private Sub FrmRelazione_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Activated
+    Private Sub FrmRelazione_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Activated, MyBase.VisibleChanged
         ' The whole document is rebuilt and the preview reset to page 1 each time the form is
-        ' activated, not only on first load.
+        ' activated or shown again (Mono activates an MDI child only on its first show), not when hidden.
+        If Not Visible Then Exit Sub
         CreaRel()
     End Sub
 End Class

@@ -42,7 +42,8 @@ Public Class FrmTubi
     End Sub
 
 
-    Private Sub FrmTubi_Activated(sender As Object, e As System.EventArgs) Handles Me.Activated
+    ' Also on VisibleChanged: Mono activates an MDI child only on its first show, not when it is shown again.
+    Private Sub FrmTubi_Activated(sender As Object, e As System.EventArgs) Handles Me.Activated, Me.VisibleChanged
         ' Activated fires every time the form regains focus, so the grids are rebuilt from Prog
         ' each time.
         Carica()
