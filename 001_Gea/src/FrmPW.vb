@@ -17,7 +17,12 @@ Public Class FrmPW
 
     Private Sub BtnCodice_Click(sender As Object, e As EventArgs) Handles BtnCodice.Click
         If Not VerifLicenza(ChkLicenza, ChkClausole) Then Exit Sub
-        PW = CInt(Val(TxtCodice.Text))
+        Try
+            PW = CInt(Val(TxtCodice.Text))
+        Catch ex As OverflowException
+            MsgBox("Codice errato", vbOKOnly, "Attivazione")
+            Exit Sub
+        End Try
         If MemCod() AndAlso VerifAttiv(False) > 0 Then ApriMain()
     End Sub
 

@@ -71,8 +71,8 @@ Public Class FrmSplash
 
     Private Sub LblInizia_Click(sender As Object, e As EventArgs) Handles LblInizia.Click
         ' Demo always goes through the activation dialog, even with days left; other types reach
-        ' it only when the count is negative.
-        If bTipoAttiv = TipoAttiv.Demo Or giorni < 0 Then
+        ' it only when no days are left (VerifAttiv gives 0 for an expired activation).
+        If bTipoAttiv = TipoAttiv.Demo Or giorni <= 0 Then
             FrmPwShow()
 
         Else

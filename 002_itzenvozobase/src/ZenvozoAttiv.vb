@@ -111,10 +111,10 @@ Public NotInheritable Class ZenvozoAttiv
         Dim apiAttiva As WebRequest = WebRequest.Create("https://my.licenze.example/api/v1/attivazione")
         apiAttiva.Method = "POST"
         apiAttiva.ContentType = "application/json; charset=utf-8"
-        InsertBody(apiAttiva, bodyattiva)
 
         Dim utenteAttiva As New PocoResponse
         Try
+            InsertBody(apiAttiva, bodyattiva)
             Dim response As WebResponse = apiAttiva.GetResponse()
             Dim reader As StreamReader = New StreamReader(response.GetResponseStream())
             Dim respString As String = reader.ReadToEnd
@@ -159,10 +159,10 @@ Public NotInheritable Class ZenvozoAttiv
         Dim apiDisattiva As WebRequest = WebRequest.Create("https://my.licenze.example/api/v1/disattivazione")
         apiDisattiva.Method = "POST"
         apiDisattiva.ContentType = "application/json; charset=utf-8"
-        InsertBody(apiDisattiva, bodyattiva)
 
         Dim utenteDisattiva As New PocoResponse
         Try
+            InsertBody(apiDisattiva, bodyattiva)
             Dim response As WebResponse = apiDisattiva.GetResponse()
             Dim reader As StreamReader = New StreamReader(response.GetResponseStream())
             Dim respString As String = reader.ReadToEnd()
