@@ -8,7 +8,7 @@ dotnet build Gea.slnx -v q -nologo || exit 1
 out=tests/Gea.Tests/bin/Debug/net48
 cp "${NUGET_PACKAGES:-$HOME/.nuget/packages}"/xunit.runner.console/2.9.3/tools/net472/* "$out"/
 log=$(mktemp)
-home=$(mktemp -d)   # a fresh user folder (Documents/Software ZENVOZO) for each run
+home=$(mktemp -d)   # a fresh user folder ($HOME/Software ZENVOZO under Mono) for each run
 HOME="$home" MONO_IOMAP=all xvfb-run -a mono "$out/xunit.console.exe" "$out/Gea.Tests.dll" -noappdomain "$@" 2>&1 | tee "$log"
 rc=${PIPESTATUS[0]}
 sum=$(grep -E "Total: [0-9]+" "$log" | tail -1)

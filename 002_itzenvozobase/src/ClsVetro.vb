@@ -40,18 +40,10 @@ Public Class ClsVetro
         Try
             cmd.ExecuteNonQuery()
         Catch ex As Exception
-            ' A missing table is created and the insert repeated; any other error is taken as the
-            ' old IDfin column, renamed before the insert is retried.
+            ' A missing table is created and the insert repeated.
             If ex.Message Like "*no such table*" Then
                 CreaTab(cnn)
                 cmd.ExecuteNonQuery()
-            Else
-                Try
-                    Dim cmd2 As New SQLite.SQLiteCommand("ALTER TABLE finVetri RENAME COLUMN IDfin TO ID", cnn)
-                    cmd2.ExecuteNonQuery()
-                    cmd.ExecuteNonQuery()
-                Catch
-                End Try
             End If
         End Try
     End Sub
@@ -74,12 +66,7 @@ Public Class ClsVetro
         Dim DR As SQLite.SQLiteDataReader
         cmd.Parameters.AddWithValue("@ID", ID)
         cmd.Parameters.AddWithValue("@nr", nr)
-        Try
-            DR = cmd.ExecuteReader
-        Catch
-            cmd.CommandText = "SELECT * FROM finVetri WHERE IDfin=@ID AND nr=@nr"
-            DR = cmd.ExecuteReader
-        End Try
+        DR = cmd.ExecuteReader
         ' Only the first row is read; with none, the fields stay unchanged.
         If DR.Read() Then Apri(DR)
         DR.Close()
@@ -92,13 +79,6 @@ Public Class ClsVetro
         Catch ex As Exception
             If ex.Message Like "*no such table*" Then
                 CreaTab(cnn)
-            Else
-                Try
-                    Dim cmd2 As New SQLite.SQLiteCommand("ALTER TABLE finVetri RENAME COLUMN IDfin TO ID", cnn)
-                    cmd2.ExecuteNonQuery()
-                    cmd.ExecuteNonQuery()
-                Catch
-                End Try
             End If
         End Try
     End Sub

@@ -1,10 +1,9 @@
-Imports System.Data.OleDb
 Imports System.Windows.Forms
 Imports Gea
 
 Public Class ProgettoTests
     ' A project built as the program builds it (system, two rooms on one manifold, two supply
-    ' sections with a local loss) is saved as SalvaProg saves it and opened back through ApriProg.
+    ' sections with a local loss) is saved through SalvaProg and opened back through ApriProg.
     <Fact>
     Public Sub SalvaEApreIlProgetto()
         Prepara()
@@ -49,11 +48,11 @@ Public Class ProgettoTests
         Dim prima = Prog
 
         sFile = Path.Combine(Path.GetTempPath(), Guid.NewGuid.ToString & ".gea")
-        File.Copy(Path.Combine(My.Application.Info.DirectoryPath, "PROG", "progGea.mdb"), sFile)
-        Dim cn As New OleDbConnection(ZenvozoIO.StringaConn(ZenvozoIO.TipoConn.OleDb, sFile, ""))
-        cn.Open()
-        prima.Salva(cn)
-        cn.Close()
+        ' The save ends with a message box: a timer on this thread closes it.
+        Using t As New Timer With {.Interval = 300, .Enabled = True}
+            AddHandler t.Tick, Sub() Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal).ToList().ForEach(Sub(x) x.Close())
+            SalvaProg()
+        End Using
         ApriProg()
         File.Delete(sFile)
 

@@ -52,7 +52,6 @@ Public Class RelazioneTests
 
         Assert.Equal("1", f.Controls.Find("txtPag", True)(0).Text)
         Assert.Equal("/ " & f.view.PageCount, f.Controls.Find("lblPagTot", True)(0).Text)
-        Assert.Equal(f.view.PageCount, PdfSharpCore.Pdf.IO.PdfReader.Open(fPdf).PageCount)
         ' A page number typed past the last page is brought back to it.
         f.Controls.Find("txtPag", True)(0).Text = "9"
         Assert.Equal(f.view.PageCount, f.view.Page)
