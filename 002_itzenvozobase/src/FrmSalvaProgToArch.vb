@@ -7,6 +7,6 @@ Public Class FrmSalvaProgToArch
 
     Private Sub Btn_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnSi.Click, BtnSiTutti.Click, BtnNo.Click
         R = CInt(CType(sender, Button).Tag)
-        Me.Hide()
+        Me.Close()
     End Sub
 End Class
