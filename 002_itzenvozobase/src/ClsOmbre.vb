@@ -101,8 +101,8 @@ Public Class ClsOmbre
     End Function
 
     ''' <summary>
-    ''' Fsh,gl of the month and orientation: the obstruction factor Fhor · Fov · Ffin (UNI/TS
-    ''' 11300-1) times the movable shading factor Fshut (ggl+sh / ggl).
+    ''' Fsh,gl of the month and orientation: the obstruction factor Fob (UNI/TS 11300-1) times the
+    ''' movable shading factor Fshut (ggl+sh / ggl).
     ''' </summary>
     Public Sub CalcFshGl(ByVal Fshut As Double, ByVal indOrient As Integer, ByVal indMese As Integer)
         mFshGl(indOrient, indMese) = Fob(indOrient, indMese) * Fshut
@@ -129,12 +129,18 @@ Public Class ClsOmbre
 
     ''' <summary>
     ''' The tables hold the horizon at 0, 10, 20, 30 and 40 degrees, overhangs and fins at 0, 30,
-    ''' 45 and 60 degrees.
+    ''' 45 and 60 degrees. The direct factor Fhor · Fov · Ffin and the diffuse one FhorD · FovD ·
+    ''' FfinD are weighed by the diffuse share of the plane's irradiance (the sky's diffuse on a
+    ''' vertical plane is half the horizontal one).
     ''' </summary>
     Private Function Fob(ByVal o As Integer, ByVal m As Integer) As Double
+        Dim fDif As Double = Clima.IrrDiff(m) / 2 / Clima.Irr(m, o)
         Return FAng(Function(k) Clima.Fhor(m, o, k), {0, 10, 20, 30, 40}, Ang(0, o)) *
                FAng(Function(k) Clima.Fov(m, o, k), {0, 30, 45, 60}, Ang(1, o)) *
-               FAng(Function(k) Clima.Ffin(m, o, k), {0, 30, 45, 60}, Ang(2, o))
+               FAng(Function(k) Clima.Ffin(m, o, k), {0, 30, 45, 60}, Ang(2, o)) * (1 - fDif) +
+               FAng(Function(k) Clima.FhorD(k), {0, 10, 20, 30, 40}, Ang(0, o)) *
+               FAng(Function(k) Clima.FovD(k), {0, 30, 45, 60}, Ang(1, o)) *
+               FAng(Function(k) Clima.FfinD(k), {0, 30, 45, 60}, Ang(2, o)) * fDif
     End Function
 
     ''' <summary>

@@ -38,8 +38,9 @@ Public Class BaseFinestraTests
     ' EN 673, 4-16-4 air, low-e 0.1 on face 3: hr = 4·sigma·283.15^3/(1/0.837 + 1/0.1 - 1) = 0.5050,
     ' Gr = 10419, Pr = 0.711, Nu = 0.035·(Gr·Pr)^0.38 = 1.034, hg = 1.6133, Ug = 1/(0.17 + 0.008 + 1/2.1183)
     ' = 1.53828. One coated gap face -> psi 0.08 (EN ISO 10077-1 Annex E, wood), Uw = 1.87098.
-    ' July solar gain on SE (Fw 0.87), 30 deg overhang Fov 0.75467, g = 0.7594 (EN 410, two clear panes):
-    ' 0.75467·0.7594·0.87·(1 - 0.5/1.8)·1.8 = 0.64816.
+    ' July solar gain on SE (Fw 0.87), 30 deg overhang: Fov(45.47 N) = 0.74 + 0.02·1.467/2 = 0.75467 on the direct
+    ' part, FovD 0.91 on the diffuse, whose share on the plane is (2.14/2)/3.58 = 0.29888 -> Fsh 0.80109;
+    ' g = 0.7594 (EN 410, two clear panes): 0.80109·0.7594·0.87·(1 - 0.5/1.8)·1.8 = 0.68804.
     <Fact>
     Public Sub VetrataCalcolataEApportiSolari()
         Dim f = Finestra(0)
@@ -53,7 +54,7 @@ Public Class BaseFinestraTests
         Assert.Equal(1.87098, f.U, 5)
         f(2) = 1
         f.ombre.Ang(1, 2) = 30
-        Assert.Equal(0.64816, f.Asol(2, 7), 5)
+        Assert.Equal(0.68804, f.Asol(2, 7), 5)
     End Sub
 
     ' Saved into a new archive (the tables are made on the first save) and read back.

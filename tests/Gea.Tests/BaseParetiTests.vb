@@ -47,20 +47,16 @@ Public Class BaseParetiTests
         End Using
     End Sub
 
-    ' UNI/TS 11300-1: Asol = alpha·Rse·U·A = 0.9·0.04·0.54096·10 = 0.19474 (U = 1/(0.17 + 1.67857)), shaded in July
-    ' on SE by a 30 deg overhang: Fov(45.47 N) = 0.74 + 0.02·1.467/2 = 0.75467. DM 26/6/2015, zone E, from 2021:
-    ' limit U 0.28, reference 0.26 -> reference Asol 0.9·0.04·0.26·10.
+    ' UNI/TS 11300-1: Asol = alpha·Rse·U·A = 0.9·0.04·0.54096·10 = 0.19474 (U = 1/(0.17 + 1.67857)). DM 26/6/2015,
+    ' zone E, from 2021: limit U 0.28, reference 0.26 -> reference Asol 0.9·0.04·0.26·10.
     <Fact>
-    Public Sub PareteEstivaConOmbre()
+    Public Sub PareteEstiva()
         Prepara()
         Dim c As New ClsClima With {.Sigla = "MI", .IDcomune = 1}
         Dim pl As New ClsPareteLeto(c, Parete(1))
         pl(2) = 10
         pl.SupEst.IndCol = 3
-        pl.Ombre.Ang(1, 2) = 30
-        pl.Ombre.CalcFshGl(1, 2, 7)
         Assert.Equal(0.19474, pl.Asol(2), 5)
-        Assert.Equal(0.75467, pl.Ombre.FshGl(2, 7), 5)
         ZenvozoRif.DefUrif(c.Zc, 0)
         ZenvozoRif.DefUlim(c.Zc, c.Regione, 0)
         Assert.Equal(0.0936, pl.AsolRif(2, 1), 9)
