@@ -236,6 +236,16 @@ Public Class ClsCarDina
       cmd.ExecuteNonQuery()
     End If
     If Bdina = 2 Then
+      ' The design point, as for the static model (OleDb binds the parameters by position).
+      cmd.CommandText = "UPDATE carDina SET Tprog=@Tprog, URprog=@URprog WHERE ID=@ID AND IDpar=@IDpar AND nr=@nr"
+      With cmd.Parameters
+        .AddWithValue("@Tprog", mTprog)
+        .AddWithValue("@URprog", mURprog)
+        .AddWithValue("@ID", ID)
+        .AddWithValue("@IDpar", IDpar)
+        .AddWithValue("@nr", nr)
+      End With
+      cmd.ExecuteNonQuery()
       Wmis.Salva(cnn, ID, IDpar, nr, 1)
       Dws.Salva(cnn, ID, IDpar, nr, 2)
       Dww.Salva(cnn, ID, IDpar, nr, 3)
@@ -281,6 +291,16 @@ Public Class ClsCarDina
       cmd.ExecuteNonQuery()
     End If
     If Bdina = 2 Then
+      ' The design point, as for the static model.
+      cmd.CommandText = "UPDATE carDina SET Tprog=@Tprog, URprog=@URprog WHERE ID=@ID AND IDpar=@IDpar AND nr=@nr"
+      With cmd.Parameters
+        .AddWithValue("@Tprog", mTprog)
+        .AddWithValue("@URprog", mURprog)
+        .AddWithValue("@ID", ID)
+        .AddWithValue("@IDpar", IDpar)
+        .AddWithValue("@nr", nr)
+      End With
+      cmd.ExecuteNonQuery()
       Wmis.Salva(cnn, ID, IDpar, nr, 1)
       Dws.Salva(cnn, ID, IDpar, nr, 2)
       Dww.Salva(cnn, ID, IDpar, nr, 3)

@@ -85,4 +85,24 @@ Public Class BaseParetiTests
         Assert.Equal(0.001, cd.Ft)
         Assert.Equal(0.84965, cd.LambdaP, 5)
     End Sub
+
+    ' Measured curves (Bdina 2): W(UR) 0 to 0.2 kg/kg, lambda(w) 0.5 to 0.9, lambda(T) +0.002/K from 10 C. At the
+    ' design point 20 C, 50 %: w 0.1, lambda 0.7 + 0.02 = 0.72, kept through saving and reopening.
+    <Fact>
+    Public Sub CurveMisurateSalvateERiaperte()
+        Using cn As New SQLite.SQLiteConnection("Data Source=:memory:")
+            cn.Open()
+            Call New SQLite.SQLiteCommand("CREATE TABLE datiDina (ID, IDpar, nr, cod, x, y); INSERT INTO datiDina VALUES " &
+                "(1,0,1,1,0,0),(1,0,1,1,1,0.2),(1,0,1,5,0,0.5),(1,0,1,5,0.2,0.9),(1,0,1,6,10,0),(1,0,1,6,30,0.04)", cn).ExecuteNonQuery()
+            Dim cd As New ClsCarDina With {.Bdina = 2}
+            cd.Wmis.Apri(cn, 1, 0, 1, 1)
+            cd.LambdaMis.Apri(cn, 1, 0, 1, 5)
+            cd.LambdaMis.Apri(cn, 1, 0, 1, 6)
+            cd.Tprog = 20 : cd.UrProg = 0.5
+            cd.Salva(cn, 1, 0, 1)
+            Dim aperto As New ClsCarDina
+            aperto.Apri(cn, 1, 0, 1)
+            Assert.Equal(0.72, aperto.LambdaP, 9)
+        End Using
+    End Sub
 End Class
