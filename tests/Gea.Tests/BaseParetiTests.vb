@@ -23,6 +23,11 @@ Public Class BaseParetiTests
         Assert.Equal(75.808, p.ChiInt, 3)
         Assert.Equal(10.165, p.ChiEst, 3)
         Assert.True(p.Yie < p.U)
+        ' A layer without data passes the product unchanged, as it leaves U.
+        p.materiali.Insert(1, New ClsMateriale With {.cat = "VAR", .descr = "Vuoto"})
+        p.CalcTot()
+        p.CalcF()
+        Assert.Equal({0.10239, 75.808}, {Math.Round(p.Yie, 5), Math.Round(p.ChiInt, 3)})
     End Sub
 
     ' The report section: drawing, layer table, and the totals table ending with U.
