@@ -44,7 +44,8 @@ INSERT INTO materiali (ID,cat,norma,descr,spess,rho,lambda,C,mu) VALUES
 (24,'INT','10351p2','Intonaco di calce e cemento',0.015,1800,0.9,1000,20),
 (25,'LEG','10456','Legno di conifera 500 kg/m³',0.02,500,0.13,1600,50),
 (26,'LAS','10456','Lastra in cartongesso',0.0125,900,0.25,1000,10);
-UPDATE materiali SET massaSup=spess*rho, res=spess/lambda;
+-- The rows give c in J/(kg·K); C is kept in kcal/(kg·K), the unit the code stores (CalToJ 4184).
+UPDATE materiali SET massaSup=spess*rho, res=spess/lambda, C=C/4184;
 
 
 -- Fw (ClsFinestra.CaricaFw): exposure factor of the glazing's solar factor, g = Fw * g normal, by number of panes
