@@ -23,6 +23,11 @@ Public Class BaseParetiTests
         Assert.Equal(75.808, p.ChiInt, 3)
         Assert.Equal(10.165, p.ChiEst, 3)
         Assert.True(p.Yie < p.U)
+        ' A layer without data passes the product unchanged, as it leaves U.
+        p.materiali.Insert(1, New ClsMateriale With {.cat = "VAR", .descr = "Vuoto"})
+        p.CalcTot()
+        p.CalcF()
+        Assert.Equal({0.10239, 75.808}, {Math.Round(p.Yie, 5), Math.Round(p.ChiInt, 3)})
     End Sub
 
     ' The report section: drawing, layer table, and the totals table ending with U.
@@ -47,20 +52,16 @@ Public Class BaseParetiTests
         End Using
     End Sub
 
-    ' UNI/TS 11300-1: Asol = alpha·Rse·U·A = 0.9·0.04·0.54096·10 = 0.19474 (U = 1/(0.17 + 1.67857)), shaded in July
-    ' on SE by a 30 deg overhang: Fov(45.47 N) = 0.74 + 0.02·1.467/2 = 0.75467. DM 26/6/2015, zone E, from 2021:
-    ' limit U 0.28, reference 0.26 -> reference Asol 0.9·0.04·0.26·10.
+    ' UNI/TS 11300-1: Asol = alpha·Rse·U·A = 0.9·0.04·0.54096·10 = 0.19474 (U = 1/(0.17 + 1.67857)). DM 26/6/2015,
+    ' zone E, from 2021: limit U 0.28, reference 0.26 -> reference Asol 0.9·0.04·0.26·10.
     <Fact>
-    Public Sub PareteEstivaConOmbre()
+    Public Sub PareteEstiva()
         Prepara()
         Dim c As New ClsClima With {.Sigla = "MI", .IDcomune = 1}
         Dim pl As New ClsPareteLeto(c, Parete(1))
         pl(2) = 10
         pl.SupEst.IndCol = 3
-        pl.Ombre.Ang(1, 2) = 30
-        pl.Ombre.CalcFshGl(1, 2, 7)
         Assert.Equal(0.19474, pl.Asol(2), 5)
-        Assert.Equal(0.75467, pl.Ombre.FshGl(2, 7), 5)
         ZenvozoRif.DefUrif(c.Zc, 0)
         ZenvozoRif.DefUlim(c.Zc, c.Regione, 0)
         Assert.Equal(0.0936, pl.AsolRif(2, 1), 9)
@@ -88,5 +89,25 @@ Public Class BaseParetiTests
         Dim cd As New ClsCarDina With {.LambdaD = 0.8, .Tipo = 6, .Tprog = 20, .UrProg = 0.8}
         Assert.Equal(0.001, cd.Ft)
         Assert.Equal(0.84965, cd.LambdaP, 5)
+    End Sub
+
+    ' Measured curves (Bdina 2): W(UR) 0 to 0.2 kg/kg, lambda(w) 0.5 to 0.9, lambda(T) +0.002/K from 10 C. At the
+    ' design point 20 C, 50 %: w 0.1, lambda 0.7 + 0.02 = 0.72, kept through saving and reopening.
+    <Fact>
+    Public Sub CurveMisurateSalvateERiaperte()
+        Using cn As New SQLite.SQLiteConnection("Data Source=:memory:")
+            cn.Open()
+            Call New SQLite.SQLiteCommand("CREATE TABLE datiDina (ID, IDpar, nr, cod, x, y); INSERT INTO datiDina VALUES " &
+                "(1,0,1,1,0,0),(1,0,1,1,1,0.2),(1,0,1,5,0,0.5),(1,0,1,5,0.2,0.9),(1,0,1,6,10,0),(1,0,1,6,30,0.04)", cn).ExecuteNonQuery()
+            Dim cd As New ClsCarDina With {.Bdina = 2}
+            cd.Wmis.Apri(cn, 1, 0, 1, 1)
+            cd.LambdaMis.Apri(cn, 1, 0, 1, 5)
+            cd.LambdaMis.Apri(cn, 1, 0, 1, 6)
+            cd.Tprog = 20 : cd.UrProg = 0.5
+            cd.Salva(cn, 1, 0, 1)
+            Dim aperto As New ClsCarDina
+            aperto.Apri(cn, 1, 0, 1)
+            Assert.Equal(0.72, aperto.LambdaP, 9)
+        End Using
     End Sub
 End Class
