@@ -44,9 +44,9 @@ Public Class ClsLocale
         End Get
         Set(ByVal Value As Integer)
             mIDimp = Value
-            ' Indices are 1-based. A system with exactly one curve gets that curve. Otherwise the
-            ' curve is cleared to 0, which stops Calcola until one is chosen.
-            If Prog.Impianti(IDimp - 1).CurveH.Count = 1 Then
+            ' Indices are 1-based. A system with exactly one curve gets that curve. Otherwise, or
+            ' with no system (0), the curve is cleared to 0, which stops Calcola until one is chosen.
+            If mIDimp > 0 AndAlso Prog.Impianti(IDimp - 1).CurveH.Count = 1 Then
                 mIDcurvaH = 1
                 AssociaCurva()
             Else

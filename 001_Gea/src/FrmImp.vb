@@ -424,6 +424,17 @@ Public Class FrmImp
                 ' Cancelling returns before CaricaCurve, so the curve grid is left as it was.
                 If esito = Windows.Forms.DialogResult.Cancel Then Exit Sub
                 Prog.Impianti.RemoveAt(IDimp - 1)
+                ' The rooms' systems are renumbered as ElimColl renumbers their manifolds: a room on
+                ' the deleted system is left without one, the others keep their curve.
+                For Each lc As ClsLocale In Prog.Locali
+                    If lc.IDimp = IDimp Then
+                        lc.IDimp = 0
+                    ElseIf lc.IDimp > IDimp Then
+                        Dim cu As Integer = lc.IDcurvaH
+                        lc.IDimp -= 1
+                        lc.IDcurvaH = cu
+                    End If
+                Next
                 ' Carica renumbers all headers and sets IDimp to 0, so the CaricaCurve below
                 ' clears the curve panel.
                 Carica()

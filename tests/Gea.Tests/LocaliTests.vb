@@ -93,6 +93,36 @@ Public Class LocaliTests
         Assert.Equal(3, p.Tratti(0).IDtuboIn)
     End Sub
 
+    ' Deleting the first system in FrmImp renumbers the rooms' systems: the room on the second keeps it and its
+    ' curve, and the rooms screen computes it; the room on the deleted one is left without a system.
+    <Fact>
+    Public Sub EliminaSistemaRinumeraILocali()
+        Dim p = NuovoProg()
+        Dim b = p.Impianti(0).Clone
+        b.CurveH.Add(b.CurveH(0).Clone)
+        p.Impianti.Add(b)
+        For i = 1 To 2
+            p.AggiungiVano()
+            p.Locali(i - 1).Area = 10 : p.Locali(i - 1).PhiH = 500
+            p.Locali(i - 1).IDimp = i
+        Next
+        p.Locali(1).IDcurvaH = 2
+        p.IDlocSfavH = 2
+        Dim frm As New FrmImp
+        frm.Carica()
+        Dim grd = CType(frm.Controls.Find("GrdImp", True)(0), DataGridView)
+        Using t As New Timer With {.Interval = 300, .Enabled = True}
+            AddHandler t.Tick, Sub() Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal).ToList().ForEach(
+                Sub(x) x.Controls.OfType(Of Button).First(Function(c) c.Text = "OK").PerformClick())
+            GetType(DataGridView).GetMethod("OnCellClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(grd, {New DataGridViewCellEventArgs(7, 0)})
+        End Using
+        frm.Dispose()
+        Assert.Equal({0, 1}, p.Locali.Select(Function(l) l.IDimp))
+        Assert.Equal({0, 2}, p.Locali.Select(Function(l) l.IDcurvaH))
+        p.Calcola()
+        Assert.True(p.Locali(1).circuito.Mh > 0)
+    End Sub
+
     ' Worst room: its drop σ fixes the supply temperature, which every room takes; the manifold adds up its rooms.
     <Fact>
     Public Sub LocaleSfavoritoECollettore()
