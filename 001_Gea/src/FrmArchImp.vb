@@ -239,6 +239,7 @@ Public Class FrmArchImp
                 DisegnaCurva(curva, Indx, base)
             Next
         End With
+        DisegnaPuntiLim(base)
     End Sub
 
     Private Sub DisegnaPuntiLim(base As Integer)

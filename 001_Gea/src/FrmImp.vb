@@ -201,6 +201,7 @@ Public Class FrmImp
             'visualizza la curva
             DisegnaCurva(CurvaH, ind, Base)
         Next
+        DisegnaPuntiLim(Base)
 
     End Sub
     Private Sub DisegnaPuntiLim(ByVal base As Integer)

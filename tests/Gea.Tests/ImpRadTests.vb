@@ -18,7 +18,8 @@ Public Class ImpRadTests
     End Function
 
     ' A system saved to the archive as FrmArchImp does is listed by FrmApriImp, opens again with its
-    ' curve and points as FrmImp adds it, and FrmArchImp draws the points and the Kh line.
+    ' curve and points as FrmImp adds it, and FrmArchImp draws the points, the Kh line and the q_max
+    ' markers.
     <Fact>
     Public Sub SalvaElencaApreEDisegna()
         Prepara()
@@ -52,7 +53,7 @@ Public Class ImpRadTests
         Dim n = grd.Rows.Cast(Of DataGridViewRow).Single(Function(x) x.HeaderCell.Value = ID.ToString).Index
         GetType(DataGridView).GetMethod("OnCellClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(grd, {New DataGridViewCellEventArgs(0, n)})
         Dim serie = CType(arch.Controls.Find("ChrCurve", True)(0), DataVisualization.Charting.Chart).Series
-        Assert.Equal({3, 2}, serie.Select(Function(s) s.Points.Count).ToArray())
+        Assert.Equal({3, 2, 1, 1}, serie.Select(Function(s) s.Points.Count).ToArray())
         Assert.Equal(5.0, Griglia(arch, "GrdCurve").Rows(0).Cells(4).Value, 9)
         arch.Dispose()
     End Sub
