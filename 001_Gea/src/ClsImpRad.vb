@@ -206,6 +206,12 @@ Public Class ClsImpRad
 		End Try
 
 
+		' The system's old curves and points go first, so that one removed in the form does not come back.
+		cmd.Parameters.AddWithValue("@ID", ID)
+		For Each tabella In {"curve", "punti"}
+			cmd.CommandText = "DELETE FROM " & tabella & " WHERE IDimp=@ID"
+			cmd.ExecuteNonQuery()
+		Next
 		For i As Integer = 1 To CurveH.Count
 			CurveH(i - 1).Salva(cnn, ID, i)
 		Next

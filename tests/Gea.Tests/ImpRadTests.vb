@@ -19,7 +19,7 @@ Public Class ImpRadTests
 
     ' A system saved to the archive as FrmArchImp does is listed by FrmApriImp, opens again with its
     ' curve and points as FrmImp adds it, and FrmArchImp draws the points, the Kh line and the q_max
-    ' markers.
+    ' markers. A point removed and the system saved over its row stays removed.
     <Fact>
     Public Sub SalvaElencaApreEDisegna()
         Prepara()
@@ -56,6 +56,14 @@ Public Class ImpRadTests
         Assert.Equal({3, 2, 1, 1}, serie.Select(Function(s) s.Points.Count).ToArray())
         Assert.Equal(5.0, Griglia(arch, "GrdCurve").Rows(0).Cells(4).Value, 9)
         arch.Dispose()
+
+        letto.CurveH(0).Punti.RemoveAt(1)
+        Using t As New Timer With {.Interval = 300, .Enabled = True}
+            AddHandler t.Tick, Sub() Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal).ToList().ForEach(Sub(x) x.Close())
+            letto.Salva(ZenvozoIO.connUte, ID)
+        End Using
+        letto.Apri(ZenvozoIO.connUte, ID)
+        Assert.Equal({4.0, 12.0}, letto.CurveH.Single().Punti.Select(Function(x) x.DeltaT))
     End Sub
 
     ' Kh is the slope through the origin; q at 29 and 35 °C come from the line Tsup(q).
