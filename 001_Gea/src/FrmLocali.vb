@@ -221,6 +221,7 @@ Public Class FrmLocali
         ' last row.
         CaricaLocale(Prog.Locali.Count, Prog.Locali.Count - 1)
         CaricaLocColl(Prog.Locali.Count - 1)
+        CaricaCbo()
     End Sub
 
     Private Sub CaricaLocale(ByVal IndLoc As Integer, ByVal IndRiga As Integer)
