@@ -261,7 +261,7 @@ Public Class FrmLocali
             Next
         End If
 
-        If Loc.IDcurvaH > 0 Then Riga.Cells(7).Value = Loc.IDcurvaH.ToString
+        If Loc.IDcurvaH > 0 Then Riga.Cells(7).Value = Loc.IDcurvaH.ToString Else Riga.Cells(7).Value = ""
 
         Riga.Cells(15).Value = Loc.Ncirc.ToString
         Riga.Cells(22).Value = "Duplica"
