@@ -212,7 +212,9 @@ Public Class ClsLocale
         Catch ex As Exception
 
         End Try
-        ' All derived values are recomputed from the loaded inputs.
+        ' All derived values are recomputed from the loaded inputs: the geometry also for a room
+        ' with no system or curve yet, which AssociaCurva leaves alone.
+        CalcGeom()
         AssociaCurva()
     End Sub
 

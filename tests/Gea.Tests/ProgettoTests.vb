@@ -31,6 +31,9 @@ Public Class ProgettoTests
                 .IDcoll = 1
             End With
         Next
+        ' A room with no system or curve yet keeps its load per m² and its manifold's area on reopening.
+        Prog.AggiungiVano()
+        Prog.Locali(2).Area = 34.7 : Prog.Locali(2).PhiH = 1582 : Prog.Locali(2).IDcoll = 1
         Prog.IDlocSfavH = 2
         Prog.SigmaH = 6
         Prog.Tubi.Add(New ClsTubo With {.Descr = "PE-X 32x3", .Bmat = 1, .IDdiam = 4})
@@ -85,6 +88,8 @@ Public Class ProgettoTests
             Assert.Equal(a.circuito.Ph, b.circuito.Ph, 6)
         Next
         Assert.Equal(prima.Collettori(0).Mh, Prog.Collettori(0).Mh, 6)
+        Assert.Equal(prima.Locali(2).Qh, Prog.Locali(2).Qh, 9)
+        Assert.Equal(prima.Collettori(0).Area, Prog.Collettori(0).Area, 9)
         For i = 0 To 1
             Dim a = prima.Tratti(i), b = Prog.Tratti(i)
             Assert.Equal(a.Descr, b.Descr)
