@@ -124,6 +124,7 @@ Public Class FrmMainGea
         ' Pulisce e apre l'oggetto Prog vuoto
         Prog = New ClsProgGea
         sFile = ""
+        Me.Text = "GEA"
 
         PulisciForm(True)
         FrmImp.Show()
