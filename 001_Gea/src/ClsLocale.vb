@@ -44,9 +44,9 @@ Public Class ClsLocale
         End Get
         Set(ByVal Value As Integer)
             mIDimp = Value
-            ' Indices are 1-based. A system with exactly one curve gets that curve. Otherwise the
-            ' curve is cleared to 0, which stops Calcola until one is chosen.
-            If Prog.Impianti(IDimp - 1).CurveH.Count = 1 Then
+            ' Indices are 1-based. A system with exactly one curve gets that curve. Otherwise, or
+            ' with no system (0), the curve is cleared to 0, which stops Calcola until one is chosen.
+            If mIDimp > 0 AndAlso Prog.Impianti(IDimp - 1).CurveH.Count = 1 Then
                 mIDcurvaH = 1
                 AssociaCurva()
             Else
@@ -212,7 +212,9 @@ Public Class ClsLocale
         Catch ex As Exception
 
         End Try
-        ' All derived values are recomputed from the loaded inputs.
+        ' All derived values are recomputed from the loaded inputs: the geometry also for a room
+        ' with no system or curve yet, which AssociaCurva leaves alone.
+        CalcGeom()
         AssociaCurva()
     End Sub
 
@@ -299,8 +301,8 @@ Public Class ClsLocale
 
     ''' <summary>
     ''' Finds the water temperature drop SigmaH for which Fz is zero. It first steps by 1 K from the
-    ''' start guess (clamped to 0) until Fz turns negative, then backs off 0.9 K and steps by 0.01
-    ''' K. Of the two final neighbours it keeps the one whose Fz is closer to zero.
+    ''' start guess (clamped to 0) until Fz turns negative, then backs off the whole 1 K step and
+    ''' steps by 0.01 K. Of the two final neighbours it keeps the one whose Fz is closer to zero.
     ''' </summary>
     Private Function InvFz() As Double
         Dim i As Double = Int(mThetaVh - mTsetH - mDThetaH)
@@ -308,7 +310,7 @@ Public Class ClsLocale
         Do While Fz(i) >= 0
             i += 1
         Loop
-        i -= 0.9
+        i -= 1
         Do While Fz(i) > 0
             i += 0.01
         Loop

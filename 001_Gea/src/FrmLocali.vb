@@ -221,6 +221,7 @@ Public Class FrmLocali
         ' last row.
         CaricaLocale(Prog.Locali.Count, Prog.Locali.Count - 1)
         CaricaLocColl(Prog.Locali.Count - 1)
+        CaricaCbo()
     End Sub
 
     Private Sub CaricaLocale(ByVal IndLoc As Integer, ByVal IndRiga As Integer)
@@ -260,7 +261,7 @@ Public Class FrmLocali
             Next
         End If
 
-        If Loc.IDcurvaH > 0 Then Riga.Cells(7).Value = Loc.IDcurvaH.ToString
+        If Loc.IDcurvaH > 0 Then Riga.Cells(7).Value = Loc.IDcurvaH.ToString Else Riga.Cells(7).Value = ""
 
         Riga.Cells(15).Value = Loc.Ncirc.ToString
         Riga.Cells(22).Value = "Duplica"
