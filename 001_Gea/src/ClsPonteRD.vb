@@ -2462,9 +2462,11 @@ Public Class ClsPonteRD
             P.nodo = Me.nodo.Clone
             P.cli = Me.cli.Clone
 
-            ' The surface resistances follow Bpianta, whose setter with 1 gives RsiOa and RsiOb
-            ' the value of RsiV.
+            ' Going through the setter means that with 1 the clone's RsiOa and RsiOb become its
+            ' RsiV.
             P.Bpianta = mBpianta
+            ' The surface resistances are copied after it, so the clone keeps its own RsiOa and
+            ' RsiOb.
             P.Rse = Rse
             P.RsiV = RsiV
             P.RsiOa = RsiOa
