@@ -2478,7 +2478,7 @@ Public Class ClsPonteRD
             P.cli.Bcc = cli.Bcc
 
             P.Ncav = mNcav
-            For i As Integer = 0 To mNcav - 1
+            For i As Integer = 0 To Cavita.Count - 1
                 P.Cavita.Add(Cavita(i).Clone)
             Next
 
@@ -2692,6 +2692,9 @@ Public Class ClsPonteRD
             Apri(dr)
             dr.Close()
         End If
+
+        'apre i dati dell'ambiente
+        cli.Apri(cnn, ID)
 
         'imposta le Rsi e le Rse
         DefRs()

@@ -1,3 +1,4 @@
+Imports System.Data.SQLite
 Imports System.Reflection
 Imports System.Windows.Forms
 Imports Gea
@@ -84,6 +85,40 @@ Public Class PonteTests
         imp = Impianto(False)
         Assert.Equal(6, imp.Ponte.VerificaPonte()(0))
         Assert.Equal(-1, imp.IndTuboPonteI)
+    End Sub
+
+    ' A system with an unheated space below at 10 °C and a pipe surface resistance of 0.005, saved
+    ' to the archive and opened again, gives the same flux on the same point. FrmArchImp hands
+    ' FrmDefPonte a clone each time.
+    <Fact>
+    Public Sub SalvaRiapreStessoFlusso()
+        Dim imp = Impianto().Clone
+        imp.Descr = "Prova " & Guid.NewGuid().ToString("N")
+        imp.Ponte.cli.Bint(0) = 1 : imp.Ponte.cli.Temper(0) = 10
+        imp.Ponte.Cavita(0).Rs = 0.005
+        imp.Ponte.DefRs()
+        Dim c As New ClsCurva With {.SpessB = 0.02, .RlambdaB = 0.05, .Interasse = 150}
+        c.Punti.Add(New ClsPunto With {.Tw = 35, .DeltaT = 15})
+        imp.CurveH.Add(c)
+        ' FrmDefPonte: Carica, then "Calcola" on the point.
+        Dim flusso = Function(i As ClsImpRad) As Double
+                         Agg(i)
+                         i.PuntoToPonte(1, 1)
+                         i.Ponte.DefRs()
+                         Agg(i)
+                         i.Ponte.Calcola()
+                         i.PonteToPunto(1, 1)
+                         Return i.CurveH(0).Punti(0).Q
+                     End Function
+        Dim q = flusso(imp)
+        ' The saves end with message boxes: a timer on this thread closes them.
+        Using t As New Timer With {.Interval = 300, .Enabled = True}
+            AddHandler t.Tick, Sub() Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal).ToList().ForEach(Sub(x) x.Close())
+            imp.Salva(ZenvozoIO.connUte)
+        End Using
+        Dim letto As New ClsImpRad
+        letto.Apri(ZenvozoIO.connUte, CInt(New SQLiteCommand("SELECT MAX(ID) FROM impRad", ZenvozoIO.connUte).ExecuteScalar()))
+        Assert.Equal(q, flusso(letto.Clone), 6)
     End Sub
 
     ' Undo then Redo in FrmDefPonte brings back the edit.
