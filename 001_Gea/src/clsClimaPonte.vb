@@ -30,16 +30,16 @@ Public Class ClsClimaPonte
             .Bdefault = Bdefault
             ' Test is set through its property first, so slots whose Bint is 0 in the new object
             ' take this value. Inside the loop, Temper comes before UR so the UR setter computes
-            ' the pressure from the copied temperature. Bint comes before Btr so the Btr setter
-            ' recomputes the temperature of Bint 1 slots from the already-copied Test.
+            ' the pressure from the copied temperature. Btr comes before Bint so the Btr setter
+            ' does not recompute the copied temperature of Bint 1 slots.
             .Test = mTest
             .UrEst = mUrEst
             For I As Integer = 0 To 3
                 .Temper(I) = mTemper(I)
                 .UR(I) = mUR(I)
+                .Btr(I) = mBtr(I)
                 .Bint(I) = mBint(I)
                 .BambNrisc(I) = BambNrisc(I)
-                .Btr(I) = mBtr(I)
             Next
             .LambdaTerra = mLambdaTerra
         End With
