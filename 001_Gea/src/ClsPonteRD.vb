@@ -2471,7 +2471,6 @@ Public Class ClsPonteRD
             P.RsiV = RsiV
             P.RsiOa = RsiOa
             P.RsiOb = RsiOb
-            P.DefRs()
 
             P.Bcond = mBcond
             P.Bmuffa = mBmuffa
@@ -2481,6 +2480,8 @@ Public Class ClsPonteRD
             For i As Integer = 0 To Cavita.Count - 1
                 P.Cavita.Add(Cavita(i).Clone)
             Next
+            ' DefRs reads the first cavity's temperature.
+            P.DefRs()
 
             ' The stored fields are copied, not the computed sums. The clone has no flux objects,
             ' so its PsiInt and PsiEst return exactly these.

@@ -256,8 +256,10 @@ Partial Public Class FrmDefPonte
         Dim punto As ClsPunto
         punto = impianto.CurveH(IDcurva - 1).Punti(Index)
         ' The point is copied into ponte before the check and copied back only after a calculation
-        ' that succeeds. Curve and point numbers are 1-based here.
+        ' that succeeds. Curve and point numbers are 1-based here. DefRs follows the pipe's new
+        ' temperature.
         impianto.PuntoToPonte(IDcurva, Index + 1)
+        ponte.DefRs()
         AggPonte()
         Dim err() As Integer = ponte.VerificaPonte()
         Dim r As Byte = 0
