@@ -2573,9 +2573,9 @@ Public Class ClsPonteRD
         For i As Integer = 0 To nodo.M - 1
             somma = 0
             For j As Integer = 0 To nodo.N - 1
-                ' Rows of zero thickness are skipped, and a row whose summed conductance is not
-                ' positive adds nothing.
-                If mSolDx.materiali(i).Spess > 0 Then
+                ' Rows of zero thickness and cells with lambda ≤ 0 (cavities) are skipped, as in
+                ' CalcR1T, and a row whose summed conductance is not positive adds nothing.
+                If mSolDx.materiali(i).Spess > 0 And nodo.mat(i)(j).Lambda > 0 Then
                     somma += mParInf.materiali(j).Spess * nodo.mat(i)(j).Lambda / mSolDx.materiali(i).Spess
                 End If
             Next
