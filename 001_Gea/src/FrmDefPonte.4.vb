@@ -257,10 +257,10 @@ Partial Public Class FrmDefPonte
         punto = impianto.CurveH(IDcurva - 1).Punti(Index)
         ' The point is copied into ponte before the check and copied back only after a calculation
         ' that succeeds. Curve and point numbers are 1-based here. DefRs follows the pipe's new
-        ' temperature.
+        ' temperature, and Aggiorna shows the widths that PuntoToPonte sets.
         impianto.PuntoToPonte(IDcurva, Index + 1)
         ponte.DefRs()
-        AggPonte()
+        Aggiorna()
         Dim err() As Integer = ponte.VerificaPonte()
         Dim r As Byte = 0
         ' Each of the three checks returns -1 when it passes.
