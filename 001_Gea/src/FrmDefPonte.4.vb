@@ -160,9 +160,10 @@ Partial Public Class FrmDefPonte
                     MessageBox.Show("Calcolo eseguito")
                 End If
             Case 6
+                ' The clicked point is calculated again, so FrmRis gets the ponte with its results.
+                If CalcolaPunto(Ind - 1, e.RowIndex) = 1 Then Exit Sub
                 Me.Hide()
                 Try
-                    ' FrmRis gets the ponte as it was last loaded by CalcolaPunto.
                     FrmRis.ponte = Me.ponte
                     FrmRis.Show()
                 Catch
