@@ -2462,23 +2462,26 @@ Public Class ClsPonteRD
             P.nodo = Me.nodo.Clone
             P.cli = Me.cli.Clone
 
-            ' The surface resistances follow Bpianta, whose setter with 1 gives RsiOa and RsiOb
-            ' the value of RsiV.
+            ' Going through the setter means that with 1 the clone's RsiOa and RsiOb become its
+            ' RsiV.
             P.Bpianta = mBpianta
+            ' The surface resistances are copied after it, so the clone keeps its own RsiOa and
+            ' RsiOb.
             P.Rse = Rse
             P.RsiV = RsiV
             P.RsiOa = RsiOa
             P.RsiOb = RsiOb
-            P.DefRs()
 
             P.Bcond = mBcond
             P.Bmuffa = mBmuffa
             P.cli.Bcc = cli.Bcc
 
             P.Ncav = mNcav
-            For i As Integer = 0 To mNcav - 1
+            For i As Integer = 0 To Cavita.Count - 1
                 P.Cavita.Add(Cavita(i).Clone)
             Next
+            ' DefRs reads the first cavity's temperature.
+            P.DefRs()
 
             ' The stored fields are copied, not the computed sums. The clone has no flux objects,
             ' so its PsiInt and PsiEst return exactly these.
@@ -2570,9 +2573,9 @@ Public Class ClsPonteRD
         For i As Integer = 0 To nodo.M - 1
             somma = 0
             For j As Integer = 0 To nodo.N - 1
-                ' Rows of zero thickness are skipped, and a row whose summed conductance is not
-                ' positive adds nothing.
-                If mSolDx.materiali(i).Spess > 0 Then
+                ' Rows of zero thickness and cells with lambda ≤ 0 (cavities) are skipped, as in
+                ' CalcR1T, and a row whose summed conductance is not positive adds nothing.
+                If mSolDx.materiali(i).Spess > 0 And nodo.mat(i)(j).Lambda > 0 Then
                     somma += mParInf.materiali(j).Spess * nodo.mat(i)(j).Lambda / mSolDx.materiali(i).Spess
                 End If
             Next
@@ -2690,6 +2693,9 @@ Public Class ClsPonteRD
             Apri(dr)
             dr.Close()
         End If
+
+        'apre i dati dell'ambiente
+        cli.Apri(cnn, ID)
 
         'imposta le Rsi e le Rse
         DefRs()

@@ -160,9 +160,10 @@ Partial Public Class FrmDefPonte
                     MessageBox.Show("Calcolo eseguito")
                 End If
             Case 6
+                ' The clicked point is calculated again, so FrmRis gets the ponte with its results.
+                If CalcolaPunto(Ind - 1, e.RowIndex) = 1 Then Exit Sub
                 Me.Hide()
                 Try
-                    ' FrmRis gets the ponte as it was last loaded by CalcolaPunto.
                     FrmRis.ponte = Me.ponte
                     FrmRis.Show()
                 Catch
@@ -256,9 +257,11 @@ Partial Public Class FrmDefPonte
         Dim punto As ClsPunto
         punto = impianto.CurveH(IDcurva - 1).Punti(Index)
         ' The point is copied into ponte before the check and copied back only after a calculation
-        ' that succeeds. Curve and point numbers are 1-based here.
+        ' that succeeds. Curve and point numbers are 1-based here. DefRs follows the pipe's new
+        ' temperature, and Aggiorna shows the widths that PuntoToPonte sets.
         impianto.PuntoToPonte(IDcurva, Index + 1)
-        AggPonte()
+        ponte.DefRs()
+        Aggiorna()
         Dim err() As Integer = ponte.VerificaPonte()
         Dim r As Byte = 0
         ' Each of the three checks returns -1 when it passes.
