@@ -70,6 +70,7 @@ Public Class FrmArchTubi
         ' with that material's diameters before IDdiam is selected.
         CboBmat.SelectedIndex = tubo.Bmat - 1
         CboIDdiam.SelectedIndex = tubo.IDdiam - 1
+        tubo.Di = Di
         TxtDi.Text = Di.ToString
     End Sub
 
