@@ -351,7 +351,8 @@ Public Class ClsProgGea
 
    ''' <summary>
    ''' Nothing is computed until a least favoured room is chosen. Manifolds go first so their totals
-   ''' reach the matching Tratti entries before each run computes.
+   ''' reach the matching Tratti entries before each run computes; then each of Tratti.Count passes
+   ''' takes the sums one level further up, so every section up to the boiler gets its feeders' flows.
    ''' </summary>
    Public Sub Calcola()
       If mIdLocSfavH <> 0 Then
@@ -368,6 +369,9 @@ Public Class ClsProgGea
 
          For Each tr As ClsTubo In Tratti
             tr.Calcola()
+            For i = 1 To Tratti.Count
+               CalcTubi(i)
+            Next
          Next
       End If
    End Sub

@@ -678,6 +678,7 @@ Public Class FrmRelazione
         ' The whole document is rebuilt and the preview reset to page 1 each time the form is
         ' activated or shown again (Mono activates an MDI child only on its first show), not when hidden.
         If Not Visible Then Exit Sub
+        Prog.Calcola()
         CreaRel()
     End Sub
 End Class

@@ -53,6 +53,7 @@ Public Class FrmTubi
     ''' Caricamento dati dei tubi
     ''' </summary>
     Private Sub Carica()
+        Prog.Calcola()
         CaricaTubi()
         CaricaTratti()
         If bMMca = 1 Then
@@ -481,11 +482,13 @@ Public Class FrmTubi
                 End Try
 
         End Select
-        'Ricalcola
-        Prog.CalcTubi(T.IDtuboIn)
+        'Ricalcola tutti i tratti fino alla caldaia
+        Prog.Calcola()
 
-        ' Aggiorna la riga della tubazione in ingresso
-        CaricaTratto(T.IDtuboIn)
+        ' Aggiorna le righe degli altri tratti
+        For i = 1 To Prog.Tratti.Count
+            If i <> IDtratto Then CaricaTratto(i)
+        Next
 
         ' Aggiorna i dati del tratto i-esimo
         AggiornaTratto(IDtratto, e.RowIndex)
@@ -740,12 +743,11 @@ Public Class FrmTubi
         T = Prog.Tratti(CboTratti.SelectedIndex)
         T.CalcPhLoc()
 
-        ' CboTratti items follow Prog.Tratti, so a selected index of 2 is section 3.
-        CaricaTratto(CboTratti.SelectedIndex + 1)
-        ' Aggiorna il tratto in entrata
-        Prog.CalcTubi(T.IDtuboIn)
-
-        CaricaTratto(T.IDtuboIn)
+        ' Ricalcola e aggiorna tutti i tratti fino alla caldaia
+        Prog.Calcola()
+        For i = 1 To Prog.Tratti.Count
+            CaricaTratto(i)
+        Next
     End Sub
 
     Private Sub RbtUmPcPa_CheckedChanged(sender As Object, e As EventArgs) Handles RbtUmPcPa.CheckedChanged

@@ -44,6 +44,37 @@ Public Class TubiTests
         Assert.Equal(120 + t2.Rh * 20 / 100 + t2.PerditaLoc(7), t3.PhOut, 6)
     End Sub
 
+    ' Two manifolds feed the main line to the boiler, the first through a riser listed after it: once the
+    ' load of a room on the first is raised, computing the project carries the new flow all the way up.
+    <Fact>
+    Public Sub CalcolaPortaLePortateFinoAllaCaldaia()
+        Prepara()
+        Prog = New ClsProgGea
+        Dim imp As New ClsImpRad With {.R0 = 0.2, .Ru = 1.2, .ThetaIh = 20, .ThetaUh = 12}
+        imp.Tubo.Di = 12
+        Dim cu As New ClsCurva With {.Interasse = 150, .RlambdaB = 0.05}
+        For Each dt In {5, 10, 15}
+            cu.Punti.Add(New ClsPunto With {.DeltaT = dt, .Q = 6.4 * dt})
+        Next
+        cu.Calcola()
+        imp.CurveH.Add(cu)
+        Prog.Impianti.Add(imp)
+        For i = 1 To 2
+            Prog.Collettori.Add(New ClsGruppo)
+            Prog.AggiungiVano()
+            Prog.Locali(i - 1).IDimp = 1 : Prog.Locali(i - 1).IDcoll = i
+            Prog.Locali(i - 1).Area = 15 : Prog.Locali(i - 1).PhiH = 700
+        Next
+        Prog.AggiungiGruppi(2)
+        Prog.Tratti(0).IDtuboIn = 4 : Prog.Tratti(1).IDtuboIn = 3
+        Prog.Tratti.AddRange({New ClsTubo, New ClsTubo With {.IDtuboIn = 3}})
+        Prog.IDlocSfavH = 1
+        Prog.Calcola()
+        Prog.Locali(0).PhiH = 900
+        Prog.Calcola()
+        Assert.Equal(Prog.Collettori(0).Mh + Prog.Collettori(1).Mh, Prog.Tratti(2).Mh, 9)
+    End Sub
+
     ' A fitting of the user's archive comes back under the category code it was saved with
     ' (the list is filtered by it) and with its K per size.
     <Fact>
