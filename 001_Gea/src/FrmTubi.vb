@@ -543,12 +543,14 @@ Public Class FrmTubi
                 GrdTratti.Columns("ColRh").HeaderText = "Perdita di carico unitaria [mm_c.a./m]"
                 GrdTratti.Columns("ColPh").HeaderText = "Perdite di carico [mm_c.a.]"
                 GrdTratti.Columns("ColPhLoc").HeaderText = "Perdite localizzate [mm_c.a.]"
+                GrdTratti.Columns("ColPhTot").HeaderText = "Perdite totali [mm_c.a.]"
                 GrdPerditeLocTratto.Columns("ColPl").HeaderText = "Perdita localizzata [mm_c.a.]"
             Else
                 GrdTratti.Columns("ColPhOut").HeaderText = "Perdita di carico in uscita [hPa]"
                 GrdTratti.Columns("ColRh").HeaderText = "Perdita di carico unitaria [Pa/m]"
                 GrdTratti.Columns("ColPh").HeaderText = "Perdite di carico [hPa]"
                 GrdTratti.Columns("ColPhLoc").HeaderText = "Perdite localizzate [hPa]"
+                GrdTratti.Columns("ColPhTot").HeaderText = "Perdite totali [hPa]"
                 GrdPerditeLocTratto.Columns("ColPl").HeaderText = "Perdita localizzata [hPa]"
             End If
             ' Values are converted only when shown, so the form is reloaded to redisplay them in
