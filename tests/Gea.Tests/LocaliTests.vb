@@ -5,7 +5,7 @@ Imports Gea
 
 Public Class LocaliTests
     ' A project with one radiant system of one curve: q = 6.4 W/m²K · Δθ, pipe Di 12 mm.
-    Private Shared Function NuovoProg() As ClsProgGea
+    Friend Shared Function NuovoProg() As ClsProgGea
         Prepara()
         Dim p As New ClsProgGea
         Prog = p

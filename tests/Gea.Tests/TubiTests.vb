@@ -48,17 +48,7 @@ Public Class TubiTests
     ' load of a room on the first is raised, computing the project carries the new flow all the way up.
     <Fact>
     Public Sub CalcolaPortaLePortateFinoAllaCaldaia()
-        Prepara()
-        Prog = New ClsProgGea
-        Dim imp As New ClsImpRad With {.R0 = 0.2, .Ru = 1.2, .ThetaIh = 20, .ThetaUh = 12}
-        imp.Tubo.Di = 12
-        Dim cu As New ClsCurva With {.Interasse = 150, .RlambdaB = 0.05}
-        For Each dt In {5, 10, 15}
-            cu.Punti.Add(New ClsPunto With {.DeltaT = dt, .Q = 6.4 * dt})
-        Next
-        cu.Calcola()
-        imp.CurveH.Add(cu)
-        Prog.Impianti.Add(imp)
+        LocaliTests.NuovoProg()
         For i = 1 To 2
             Prog.Collettori.Add(New ClsGruppo)
             Prog.AggiungiVano()
