@@ -194,6 +194,8 @@ Public Class ClsCarDina
       LambdaMis.Apri(cnn, ID, IDpar, nr, 5)
       LambdaMis.Apri(cnn, ID, IDpar, nr, 6)
       Sd.Apri(cnn, ID, IDpar, nr, 10)
+      mLambdaD = LambdaMis.VxRif
+      mLambdaP = LambdaMis.V(mTprog, Wmis.V(mURprog))
     End If
   End Sub
 

@@ -92,13 +92,16 @@ Public Class BaseParetiTests
     End Sub
 
     ' Measured curves (Bdina 2): W(UR) 0 to 0.2 kg/kg, lambda(w) 0.5 to 0.9, lambda(T) +0.002/K from 10 C. At the
-    ' design point 20 C, 50 %: w 0.1, lambda 0.7 + 0.02 = 0.72, kept through saving and reopening.
+    ' design point 20 C, 50 %: w 0.1, lambda 0.7 + 0.02 = 0.72, kept through saving and reopening, in a SQLite
+    ' file and in an Access (OleDb) file (late-bound calls pick the overload of each connection).
     <Fact>
     Public Sub CurveMisurateSalvateERiaperte()
-        Using cn As New SQLite.SQLiteConnection("Data Source=:memory:")
+        For Each cn As Object In {New SQLite.SQLiteConnection("Data Source=:memory:"),
+                New OleDb.OleDbConnection(ZenvozoIO.StringaConn(ZenvozoIO.TipoConn.OleDb, Path.GetTempFileName))}
             cn.Open()
-            Call New SQLite.SQLiteCommand("CREATE TABLE datiDina (ID, IDpar, nr, cod, x, y); INSERT INTO datiDina VALUES " &
-                "(1,0,1,1,0,0),(1,0,1,1,1,0.2),(1,0,1,5,0,0.5),(1,0,1,5,0.2,0.9),(1,0,1,6,10,0),(1,0,1,6,30,0.04)", cn).ExecuteNonQuery()
+            Dim sql = "CREATE TABLE datiDina (ID, IDpar, nr, cod, x, y); INSERT INTO datiDina VALUES " &
+                "(1,0,1,1,0,0),(1,0,1,1,1,0.2),(1,0,1,5,0,0.5),(1,0,1,5,0.2,0.9),(1,0,1,6,10,0),(1,0,1,6,30,0.04)"
+            If TypeOf cn Is OleDb.OleDbConnection Then Call New OleDb.OleDbCommand(sql, cn).ExecuteNonQuery() Else Call New SQLite.SQLiteCommand(sql, cn).ExecuteNonQuery()
             Dim cd As New ClsCarDina With {.Bdina = 2}
             cd.Wmis.Apri(cn, 1, 0, 1, 1)
             cd.LambdaMis.Apri(cn, 1, 0, 1, 5)
@@ -108,6 +111,7 @@ Public Class BaseParetiTests
             Dim aperto As New ClsCarDina
             aperto.Apri(cn, 1, 0, 1)
             Assert.Equal(0.72, aperto.LambdaP, 9)
-        End Using
+            cn.Close()
+        Next
     End Sub
 End Class
