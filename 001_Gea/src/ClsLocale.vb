@@ -301,8 +301,9 @@ Public Class ClsLocale
 
     ''' <summary>
     ''' Finds the water temperature drop SigmaH for which Fz is zero. It first steps by 1 K from the
-    ''' start guess (clamped to 0) until Fz turns negative, then backs off the whole 1 K step and
-    ''' steps by 0.01 K. Of the two final neighbours it keeps the one whose Fz is closer to zero.
+    ''' start guess (clamped to 0) until Fz turns negative, then backs off 0.99 K, so that the 0.01 K
+    ''' steps start just above the last point where Fz &gt;= 0 (Fz(0) is always 0). Of the two final
+    ''' neighbours it keeps the one whose Fz is closer to zero.
     ''' </summary>
     Private Function InvFz() As Double
         Dim i As Double = Int(mThetaVh - mTsetH - mDThetaH)
@@ -310,7 +311,7 @@ Public Class ClsLocale
         Do While Fz(i) >= 0
             i += 1
         Loop
-        i -= 1
+        i -= 0.99
         Do While Fz(i) > 0
             i += 0.01
         Loop

@@ -259,6 +259,10 @@ Public Class FrmLocali
             For i As Integer = 1 To Prog.Impianti(Loc.IDimp - 1).CurveH.Count
                 cb.Items.Add(i.ToString)
             Next
+        Else
+            Riga.Cells(6).Value = ""
+            cb = Riga.Cells(7)
+            cb.Items.Clear()
         End If
 
         If Loc.IDcurvaH > 0 Then Riga.Cells(7).Value = Loc.IDcurvaH.ToString Else Riga.Cells(7).Value = ""

@@ -146,8 +146,11 @@ Public Class LocaliTests
         Assert.Equal(p.Locali(0).circuito.Mh + 2 * p.Locali(1).circuito.Mh, p.Collettori(0).Mh, 9)
         Assert.Equal(3, p.Collettori(0).Ncirc)
         ' Duplicating a room gives a copy with its circuit's flow computed; a copy of the worst room finds its σ
-        ' again (within the 0.01 K search step).
+        ' again (within the 0.01 K search step), also under 1 K.
         Assert.Equal(p.Locali(0).circuito.Mh, p.Locali(0).Clone.circuito.Mh, 9)
         Assert.Equal(4, p.Locali(1).Clone.SigmaH, 0.01)
+        p.SigmaH = 0.8
+        p.Calcola()
+        Assert.Equal(0.8, p.Locali(1).Clone.SigmaH, 0.01)
     End Sub
 End Class
