@@ -229,7 +229,7 @@ Public Class ClsCurva
     End Sub
 
     ''' <summary>
-    ''' Sets the fields and not the properties, so LambdaB is not worked out here. A missing
+    ''' Sets the fields and not the properties, then works out LambdaB from them. A missing
     ''' SpessB column leaves mSpessB as it was.
     ''' </summary>
     Public Sub Apri(ByRef dr As IDataReader)
@@ -239,6 +239,7 @@ Public Class ClsCurva
             mSpessB = dr.Item("SpessB")
         Catch ex As Exception
         End Try
+        If mRlambdaB > 0 Then mLambdaB = mSpessB / mRlambdaB
     End Sub
 
     Public Function Clone() As ClsCurva
