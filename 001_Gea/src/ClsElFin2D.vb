@@ -41,6 +41,7 @@ Public Class ClsElFin2D
     Private mFlPar(3) As Double
     Private mFlSol(3) As Double
     Public annulla As Byte
+    Private mAnnullato As Boolean
     Public iBordoIni(3) As Integer
     Public jBordoIni(3) As Integer
 
@@ -217,11 +218,11 @@ Public Class ClsElFin2D
                 hX1 = 0
                 If b(0, 1) = 0 Then
                     ri = Namb(lambda(i, 1))
-                    hX1 = mho(ri)
+                    If ri <> 4 Then hX1 = mho(ri)
                 End If
                 If b(1, 1) = 0 Then
                     ri = Namb(lambda(i + 1, 1))
-                    hX1 = mho(ri)
+                    If ri <> 4 Then hX1 = mho(ri)
                 End If
                 ElementoMatrice(N, 0, i, b, 0, hX1, 0, 0, bTipo)
                 If hX1 > 0 Then tn(N) = te(ri) * hX1 * deltaX(1) / 2
@@ -322,11 +323,11 @@ Public Class ClsElFin2D
                 hX0 = 0
                 If b(0, 0) = 0 Then
                     ri = Namb(lambda(i, mNtot))
-                    If b(1, 0) > 0 Then hX0 = mho(ri)
+                    If b(1, 0) > 0 And ri <> 4 Then hX0 = mho(ri)
                 End If
                 If b(1, 0) = 0 Then
                     ri = Namb(lambda(i + 1, mNtot))
-                    If b(0, 0) > 0 Then hX0 = mho(ri)
+                    If b(0, 0) > 0 And ri <> 4 Then hX0 = mho(ri)
                 End If
                 If hX0 > 0 Then tn(N) = te(ri) * hX0 * deltaX(mNtot) / 2
                 ElementoMatrice(N, mNtot, i, b, hX0, 0, 0, 0, bTipo)
@@ -359,11 +360,11 @@ Public Class ClsElFin2D
                 hY1 = 0
                 If b(0, 0) = 0 Then
                     ri = Namb(lambda(mMtot, j))
-                    If b(0, 1) > 0 Then hY1 = mhv(ri)
+                    If b(0, 1) > 0 And ri <> 4 Then hY1 = mhv(ri)
                 End If
                 If b(0, 1) = 0 Then
                     ri = Namb(lambda(mMtot, j + 1))
-                    If b(0, 0) > 0 Then hY1 = mhv(ri)
+                    If b(0, 0) > 0 And ri <> 4 Then hY1 = mhv(ri)
                 End If
                 ' The local hY1 goes into the hY0 slot, where ElementoMatrice uses deltaY(mMtot).
                 ElementoMatrice(N, j, mMtot, b, 0, 0, hY1, 0, bTipo)
@@ -434,7 +435,7 @@ Public Class ClsElFin2D
         ' If no first step exists, the loop is skipped and only the start node is recorded.
         vb = StepBordo(i0, j0)
         ricHor = CInt(vb(3))
-        While Not (i0 = i1 And j0 = j1) OrElse n > 10000
+        While Not (i0 = i1 And j0 = j1) AndAlso n <= 10000
             Try
                 mTempSup(Index, n) = vb(0) : mXsup(Index, n) = mXsup(Index, n - 1) + Math.Abs(vb(1)) + Math.Abs(vb(2))
             Catch ex As Exception
@@ -584,7 +585,7 @@ Public Class ClsElFin2D
     ''' </summary>
     ''' <param name="te">Temperature esterne su 4 lati(indici 0-3)</param>
     ''' <param name="btipo">0 = Temperature; 1 = Pressioni</param>
-    ''' <returns>0 = Tutto ok; 1 = Errore di dimensionamento</returns>
+    ''' <returns>0 = Tutto ok; 1 = Errore di dimensionamento o calcolo annullato</returns>
     Public Function Calcola(te() As Double, btipo As Byte) As Byte
         Dim fError As Byte = 0
         ' This is a first estimate of the node count; ScriviMat replaces it. mat holds (mNmat+1)²
@@ -603,6 +604,10 @@ Public Class ClsElFin2D
         ' values the caller stored there.
         ScriviMat(btipo, te)
         Risolvi()
+        If mAnnullato Then
+            fError = 1
+            Return fError
+        End If
         If btipo = 0 Then
             ' Slot 0 is unused; node numbers from mappa index temp and press starting at 1.
             ReDim temp(mNmat)
@@ -844,6 +849,7 @@ Public Class ClsElFin2D
     ''' solved, and OK carries on with that pivot.
     ''' </summary>
     Protected Sub Risolvi()
+        mAnnullato = True
         VerMat()
         Dim num As Double
         For i As Integer = 1 To mNmat
@@ -891,6 +897,7 @@ Public Class ClsElFin2D
             tn(i) = (tn(i) - num) / mat(i, i)
             My.Application.DoEvents()
         Next
+        mAnnullato = False
     End Sub
     ReadOnly Property Nmat() As Integer
         Get
