@@ -147,6 +147,7 @@ Public Class ClsImpRad
         If rd.HasRows Then
             ' Answering No leaves the database unchanged.
             If MessageBox.Show("Elemento già presente. Sovrascrivere?", "Salva", MessageBoxButtons.YesNo) = Windows.Forms.DialogResult.No Then
+                rd.Close()
                 Exit Sub
             End If
             rd.Read()
