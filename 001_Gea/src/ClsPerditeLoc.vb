@@ -91,7 +91,7 @@ Public Class ClsPerditeLoc
         End Try
         If dr.HasRows Then
             If MessageBox.Show("Elemento già presente. Sovrascrivere?", "Salva",
-                               MessageBoxButtons.OKCancel) = System.Windows.Forms.DialogResult.Cancel Then Exit Sub
+                               MessageBoxButtons.OKCancel) = System.Windows.Forms.DialogResult.Cancel Then dr.Close() : Exit Sub
             dr.Read()
             ID = dr("ID")
             dr.Close()
