@@ -90,6 +90,7 @@ Public Class ClsTubo
             Dim result As DialogResult = MessageBox.Show(sq, "Salva", MessageBoxButtons.OKCancel)
 
             If result = DialogResult.Cancel Then
+                ris.Close()
                 Exit Sub
             End If
             ' On overwrite the existing row's ID is reused, so the delete-and-insert replaces it.
@@ -226,6 +227,7 @@ Public Class ClsTubo
             PerditeLoc.Add(pl)
         Loop
         dr.Close()
+        CalcPhLoc()
     End Sub
     Public Sub Apri(ByRef cnn As SQLiteConnection, ID As Integer)
         Dim cmd As New SQLiteCommand("SELECT * FROM tubi WHERE ID=" & ID, cnn)
@@ -295,7 +297,8 @@ Public Class ClsTubo
         End Try
 
 
-        ' The OleDb Apri loads fittings after this call, so PhLoc and PhTot here leave them out.
+        ' The OleDb Apri loads fittings after this call, so PhLoc and PhTot here leave them out
+        ' until it recomputes them.
         Calcola()
     End Sub
     Private Sub CreaTabella(ByRef cnn As OleDbConnection, tabella As String)
@@ -348,11 +351,12 @@ Public Class ClsTubo
             mVh = 4 * mMh / (11309.733552923255 * mDi ^ 2 * RhoAcqua(mThetaH))
         End If
 
-        ' With no flow, mRh is cleared, even a user-entered one, and PhLoc/PhTot keep their
-        ' earlier values.
+        ' With no flow, a computed mRh is cleared, a user-entered one is kept, and PhLoc/PhTot
+        ' are recomputed.
         If Vh = 0 Then
-            mRh = 0
+            If mBRhUte = 0 Then mRh = 0
             mPh = 0
+            CalcPhLoc()
             Exit Sub
         End If
 
@@ -449,9 +453,9 @@ Public Class ClsTubo
             Else
                 mBRhUte = 1
             End If
-            ' Only mPh changes for a nonzero value. PhTot stays stale until the next Calcola or
-            ' CalcPhLoc.
+            ' For a nonzero value only mPh and PhTot are updated, without a full Calcola.
             mPh = mRh * mLungh / 100
+            mPhTot = PhOut + mPh + mPhLoc
         End Set
     End Property
 
