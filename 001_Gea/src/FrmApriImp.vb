@@ -91,6 +91,8 @@ Public Class FrmApriImp
                     Catch ex As Exception
                         MessageBox.Show(ex.Message)
                     End Try
+                    CaricaImp()
+                    IDimp = 0
                 End If
             Case 5 'Select
                 Me.Close()
