@@ -25,8 +25,8 @@ Public Class FrmArchImp
 
     ''' <summary>
     ''' Rebuilds the systems list from impRad in ID order and clears the curve and point grids. The
-    ''' same impianto object is filled by Apri for each row, and ScriviImpianto then reads its
-    ''' fields.
+    ''' temporary impianto object is filled by Apri for each row, and ScriviImpianto then reads its
+    ''' fields; the selected system is put back afterwards.
     ''' </summary>
     Public Sub Carica()
         GrdImp.Rows.Clear()
@@ -37,15 +37,22 @@ Public Class FrmArchImp
         Dim reader As SQLiteDataReader
 
         Dim ID As Integer
+        Static errMostrato As Boolean
 
         Try
             reader = comm.ExecuteReader
         Catch ex As Exception
-            ' If the query fails, the grids stay empty and no message is shown.
+            ' If the query fails, the grids stay empty and the message is shown once until a load succeeds.
+            If Not errMostrato Then
+                errMostrato = True
+                MessageBox.Show(ex.Message)
+            End If
             Exit Sub
         End Try
+        errMostrato = False
 
-
+        Dim impSel As ClsImpRad = impianto
+        impianto = New ClsImpRad
         ID = 0
         While reader.Read
             ID = reader("ID")
@@ -55,6 +62,7 @@ Public Class FrmArchImp
             ScriviImpianto(GrdImp.Rows.Count - 1, ID)
         End While
         reader.Close()
+        impianto = impSel
         GrdImp.ClearSelection()
     End Sub
 
