@@ -49,6 +49,7 @@ Public Class FrmArchTubi
                 Dim comm As SQLiteCommand
                 comm = New SQLiteCommand("DELETE FROM tubi WHERE ID=" & IDtubo, ZenvozoIO.connUte)
                 comm.ExecuteNonQuery()
+                comm.Dispose()
                 ModIO.CaricaTubi(GrdTubi)
             End If
 
