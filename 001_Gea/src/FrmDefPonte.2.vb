@@ -524,8 +524,13 @@ Partial Public Class FrmDefPonte
         g.FillRectangle(sb, 0, 0, 50, 20)
         g.DrawString(CInt(Index / 10).ToString, font, objSolidBrush, 18, 4)
         g.Dispose()
+        font.Dispose()
+        objSolidBrush.Dispose()
+        sb.Dispose()
 
-        Return bmp.Clone()
+        Dim copia As System.Drawing.Image = DirectCast(bmp.Clone(), System.Drawing.Image)
+        bmp.Dispose()
+        Return copia
 
     End Function
 
