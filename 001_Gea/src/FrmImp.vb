@@ -142,9 +142,9 @@ Public Class FrmImp
             For I As Integer = 1 To N
                 ScriviPunto(I)
             Next
-            ' The label is only rewritten when the curve has points.
-            LblCurva.Text = "R_λ,b=" & CurvaH.RlambdaB & "m²K/W, interasse=" & CurvaH.Interasse & "mm"
         End If
+        ' The label is rewritten for every selected curve, with or without points.
+        LblCurva.Text = "R_λ,b=" & CurvaH.RlambdaB & "m²K/W, interasse=" & CurvaH.Interasse & "mm"
 
     End Sub
 
