@@ -114,7 +114,7 @@ Module ModIO
             grd.Rows.Add()
             CaricaTubo(grd, ID, grd.Rows.Count, tubo)
         End While
-        rdrTub.Read()
+        rdrTub.Close()
         grd.ClearSelection()
     End Sub
     Public Sub CaricaTubo(ByRef grd As Windows.Forms.DataGridView, ByVal IndTubo As Integer, ByVal IndRiga As Integer, ByVal tu As ClsTubo)
@@ -163,10 +163,13 @@ Module ModIO
         Prog = New ClsProgGea
         Dim conn As New OleDbConnection
         conn = New OleDbConnection(ZenvozoIO.StringaConn(ZenvozoIO.TipoConn.Access, sFile, ""))
-        conn.Open()
-        Prog.Apri(conn)
-        conn.Close()
-        conn.Dispose()
+        Try
+            conn.Open()
+            Prog.Apri(conn)
+        Finally
+            conn.Close()
+            conn.Dispose()
+        End Try
     End Sub
     Public Sub SalvaProg(Optional IDimp As Integer = 0)
         ' Cancelling the dialog leaves sFile empty, and nothing is saved.
@@ -194,6 +197,8 @@ Module ModIO
             My.Computer.FileSystem.CopyFile(My.Application.Info.DirectoryPath & "\PROG\progGea.mdb", sTmp)
         Catch ex As Exception
             MessageBox.Show(ex.Message, "Salva", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Application.UseWaitCursor = False
+            Exit Sub
         End Try
         Dim conn As New OleDbConnection
         conn.ConnectionString = ZenvozoIO.StringaConn(ZenvozoIO.TipoConn.Access, sTmp, "")
