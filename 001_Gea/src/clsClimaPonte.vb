@@ -28,6 +28,7 @@ Public Class ClsClimaPonte
         With A
             .IndMese = IndMese
             .Bdefault = Bdefault
+            .Bcc = Bcc
             ' Test is set through its property first, so slots whose Bint is 0 in the new object
             ' take this value. Inside the loop, Temper comes before UR so the UR setter computes
             ' the pressure from the copied temperature. Btr comes before Bint so the Btr setter
@@ -221,9 +222,22 @@ Public Class ClsClimaPonte
             ' bAmbNrisc and btr are written only for slots with Bint 1. Other rows keep the column
             ' defaults.
             If mBint(I) = 1 Then
-                cmd.CommandText = "UPDATE condContorno SET bAmbNrisc=" & BambNrisc(I) & ", btr=" & ZenvozoUtil.VirgPunto(mBtr(I).ToString) &
-                       " WHERE ID=" & ID & " AND nr=" & I
-                cmd.ExecuteNonQuery()
+                Try
+                    cmd.CommandText = "UPDATE condContorno SET bAmbNrisc=" & BambNrisc(I) & ", btr=" & ZenvozoUtil.VirgPunto(mBtr(I).ToString) &
+                           " WHERE ID=" & ID & " AND nr=" & I
+                    cmd.ExecuteNonQuery()
+                Catch ex As Exception
+                    cmd.CommandText = "ALTER TABLE condContorno ADD bAmbNrisc INTEGER DEFAULT 0"
+                    cmd.ExecuteNonQuery()
+                    cmd.CommandText = "ALTER TABLE condContorno ADD btr DOUBLE DEFAULT 0"
+                    cmd.ExecuteNonQuery()
+                    cmd.CommandText = "UPDATE condContorno SET bAmbNrisc=0, btr=0"
+                    cmd.ExecuteNonQuery()
+
+                    cmd.CommandText = "UPDATE condContorno SET bAmbNrisc=" & BambNrisc(I) & ", btr=" & ZenvozoUtil.VirgPunto(mBtr(I).ToString) &
+                           " WHERE ID=" & ID & " AND nr=" & I
+                    cmd.ExecuteNonQuery()
+                End Try
             End If
         Next
     End Sub
@@ -287,7 +301,7 @@ Public Class ClsClimaPonte
             cmd.CommandText = "INSERT INTO condContorno (ID, nr, bInt, temp, ur) VALUES (" & ID & ", " & I & ", " & mBint(I) & ", " & ZenvozoUtil.VirgPunto(mTemper(I).ToString) &
                        ", " & ZenvozoUtil.VirgPunto(mUR(I).ToString) & ")"
             cmd.ExecuteNonQuery()
-            ' Here, unlike in the OleDb Salva, a failed update of these two columns is retried
+            ' Here, as in the OleDb Salva, a failed update of these two columns is retried
             ' after adding them.
             If mBint(I) = 1 Then
                 Try
