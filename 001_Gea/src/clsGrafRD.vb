@@ -290,6 +290,8 @@ Public Class clsGrafRD
         End With
         Dim p As New Pen(Color.Black, 3)
         g.DrawRectangle(p, linSx, linUp, linDx - linSx, linDwn - linUp)
+        p.Dispose()
+        g.Dispose()
 
     End Sub
 
@@ -648,8 +650,8 @@ Public Class clsGrafRD
             g.DrawString(Temp.ToString("0.0°C"), f, Brushes.Black, 0, y0 + spT * sx - 4)
         Next
         If mxMax > 0 Then
-            g.DrawLine(Pens.Blue, x0 * xS, y0, x0 * xS, dimY - BordoDwn)
-            g.DrawString("0", f, Brushes.Black, x0 * xS - 5, dimY - 25)
+            g.DrawLine(Pens.Blue, x0, y0, x0, dimY - BordoDwn)
+            g.DrawString("0", f, Brushes.Black, x0 - 5, dimY - 25)
         End If
 
         Dim PennaTnAmbA As New Pen(Color.Blue, 2)
@@ -837,14 +839,14 @@ Public Class clsGrafRD
     ''' </summary>
     Public Sub DisegnaRis(dimX As Integer, dimY As Integer, tipo As Byte, bGr As Byte, VMax As Double, VMin As Double)
 
+        Dim g As Graphics = ImpostaGraf(dimX, dimY)
+
         If VMax = 0 And VMin = 0 Then
             CalcMinMax(tipo)
         Else
             mValMax = VMax
             mValMin = VMin
         End If
-
-        Dim g As Graphics = ImpostaGraf(dimX, dimY)
         Dim f(1) As Double, tau, tempSat, urel, v As Double
         Dim x, y As Single, ff(2) As Double
         Dim i, k As Integer
@@ -903,7 +905,11 @@ Public Class clsGrafRD
             Call DisegnaPonteMat(dimX, dimY, 0, g)
         End If
 
-        If tipo = 1 Then Call DisegnaLineeFlusso(g)
+        If tipo = 1 Then
+            Call DisegnaLineeFlusso(g)
+            g.Flush()
+            g.Dispose()
+        End If
 
         If tipo = 2 Then Call DisegnaPonteMat(dimX, dimY, 0, g)
     End Sub
@@ -1025,8 +1031,9 @@ Public Class clsGrafRD
     ''' Paints a spess x spess square whose top-left corner is one pixel up and left of (x, y).
     ''' </summary>
     Private Sub DisegnaPunto(g As Graphics, x As Single, y As Single, spess As Integer, c As Color)
-        Dim b As New SolidBrush(c)
-        g.FillRectangle(b, x - 1, y - 1, spess, spess)
+        Using b As New SolidBrush(c)
+            g.FillRectangle(b, x - 1, y - 1, spess, spess)
+        End Using
     End Sub
 
     ''' <summary>
