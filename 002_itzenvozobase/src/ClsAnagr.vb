@@ -29,12 +29,13 @@ Public Class ClsAnagr
     Public Sub Apri(cnn As OleDbConnection)
         Dim cmd As New OleDbCommand("SELECT * FROM anagr", cnn)
         Try
-            Dim DR As OleDbDataReader = cmd.ExecuteReader
-            ' Only the first row is read; with no rows the fields keep their current values.
-            If Not DR.HasRows Then Return
-            DR.Read()
-            Apri(DR)
-            DR.Close()
+            Using DR As OleDbDataReader = cmd.ExecuteReader
+                ' Only the first row is read; with no rows the fields keep their current values.
+                If Not DR.HasRows Then Return
+                DR.Read()
+                Apri(DR)
+                DR.Close()
+            End Using
         Catch
 
         End Try
@@ -43,11 +44,12 @@ Public Class ClsAnagr
     Public Sub Apri(cnn As SQLite.SQLiteConnection)
         Dim cmd As New SQLite.SQLiteCommand("SELECT * FROM anagr", cnn)
         Try
-            Dim DR As SQLite.SQLiteDataReader = cmd.ExecuteReader
-            If Not DR.HasRows Then Return
-            DR.Read()
-            Apri(DR)
-            DR.Close()
+            Using DR As SQLite.SQLiteDataReader = cmd.ExecuteReader
+                If Not DR.HasRows Then Return
+                DR.Read()
+                Apri(DR)
+                DR.Close()
+            End Using
         Catch
 
         End Try
