@@ -94,6 +94,8 @@ Public Class ClsClima
     Private mImsProv2 As Double
     Private mIrrProv1(12, 8) As Double     ' irradianze delle 2 province che si alternano
     Private mIrrProv2(12, 8) As Double
+    Private mIrrDiffProv1(12) As Double     ' irradianze diffuse delle 2 province che si alternano
+    Private mIrrDiffProv2(12) As Double
     Private mTmaxRif As Double       ' temperatura esterna massima della provincia di riferimento
     Private mTmax As Double       ' temperatura esterna massima del comune corrente
     Private mDeltaEst As Double       ' escursione termica estiva
@@ -233,7 +235,7 @@ Public Class ClsClima
                 For j = 0 To 8
                     mIrr(i, j) = Interp(mLat, mLatProv1, mLatProv2, mIrrProv1(i, j), mIrrProv2(i, j))
                 Next
-                mIrrDiff(i) = Interp(mLat, mLatProv1, mLatProv2, mIrrProv1(i, 6), mIrrProv2(i, 6))
+                mIrrDiff(i) = Interp(mLat, mLatProv1, mLatProv2, mIrrDiffProv1(i), mIrrDiffProv2(i))
             Next
         Else
             mIrr(indMese, indOrient) = Interp(mLat, mLatProv1, mLatProv2, mIrrProv1(indMese, indOrient), mIrrProv2(indMese, indOrient))
@@ -545,6 +547,7 @@ Public Class ClsClima
                     mFfinD(dtr.Item("angolo")) = dtr("F")
             End Select
         End While
+        dtr.Close()
     End Sub
     ' restituisce i Fhor, Fov e Ffin calcolati
     Public ReadOnly Property Fov(index1 As Integer, index2 As Integer, index3 As Integer) As Double
@@ -826,14 +829,17 @@ Public Class ClsClima
             cmm.Parameters.AddWithValue("@istat", value)
             ' When no row matches, reading the empty result throws before mSigla is assigned. The
             ' error is swallowed and the location is left unchanged.
+            Dim dtr As OleDb.OleDbDataReader = Nothing
             Try
-                Dim dtr As OleDb.OleDbDataReader = cmm.ExecuteReader()
+                dtr = cmm.ExecuteReader()
                 dtr.Read()
                 mSigla = dtr.Item("sigla").ToString()
                 SelSigla()  ' Aggiorna sigla provincia
                 mIDcomune = dtr.Item("ID")
                 SelComune()
             Catch
+            Finally
+                If dtr IsNot Nothing Then dtr.Close()
             End Try
         End Set
     End Property
@@ -905,6 +911,7 @@ Public Class ClsClima
                 mImsProv2 = dtr.Item("irradianza")
                 dtr.Close()
                 LeggiIrr(IDprov, mIrrProv2)
+                Array.Copy(mIrrDiff, mIrrDiffProv2, 13)
                 CalcIrr()
             End If
             cmm.Dispose()
@@ -1159,6 +1166,7 @@ Public Class ClsClima
                 End If
             Next
             dtr.Close()
+            CalcT()
             ' serve per calcolare le temperature esterne medie per tutti i mesi e le ore
             CalcTora()
         End Set
@@ -1249,6 +1257,7 @@ Public Class ClsClima
             ' under norm 1 straight into mIrr.
             If mIndNorma = 0 Then
                 LeggiIrr(IDprov, mIrrProv1)
+                Array.Copy(mIrrDiff, mIrrDiffProv1, 13)
             Else
                 LeggiIrr(IDprov, mIrr)
             End If
@@ -1785,7 +1794,7 @@ Public Class ClsClima
         Else
             ' Mese in parte
             ' Determina il giorno del mese
-            Dim giorno As Integer = Index - (subIndex - GiorniMese(mese))
+            Dim giorno As Integer = (Index - (subIndex - 24 * GiorniMese(mese)) - 1) \ 24 + 1
             ' In partly heated months before June heating covers the first days of the month; from
             ' June on it covers the last days.
             If mese < 6 Then
@@ -1852,13 +1861,13 @@ Public Class ClsClima
         Select Case mGG
             Case 0
                 mZc = " "
-            Case 1 To 600
+            Case 0 To 600
                 mZc = "A"
-            Case 601 To 900
+            Case 600 To 900
                 mZc = "B"
-            Case 901 To 1400
+            Case 900 To 1400
                 mZc = "C"
-            Case 1401 To 2100
+            Case 1400 To 2100
                 mZc = "D"
             Case 2100 To 3000
                 mZc = "E"
