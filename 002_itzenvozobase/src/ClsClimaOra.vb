@@ -225,6 +225,8 @@ Public Class ClsClimaOra
             End Try
             Dim cmd As New OleDbCommand("SELECT * FROM datiOrari WHERE IDloc=" & mIDloc _
                     & " ORDER BY ora", conn)
+            dtRead = Nothing
+            Try
             dtRead = cmd.ExecuteReader()
             r = 1
             While dtRead.Read()
@@ -269,6 +271,10 @@ Public Class ClsClimaOra
             End If
             dtRead.Close()
             conn.Close()
+            Finally
+                If dtRead IsNot Nothing Then dtRead.Close()
+                conn.Close()
+            End Try
         Else
             conn.ConnectionString = mConnStrOraCTI
             Try
@@ -873,6 +879,7 @@ Public Class ClsClimaOra
             graf.DisegnaStep(i, oraIni, tMed, tMedNext, graf.ValMin, p)
             tMed = tMedNext
         Next
+        p.Dispose()
 
     End Sub
 
@@ -905,6 +912,7 @@ Public Class ClsClimaOra
                 tMed = tMedNext
             End If
         Next
+        p.Dispose()
     End Sub
 
 End Class
