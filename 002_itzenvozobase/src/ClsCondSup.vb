@@ -68,8 +68,8 @@ Public Class ClsCondSup
 
     Public Function Clone() As ClsCondSup
         ' Properties are assigned one by one, and each setter recalculates. controTerra is
-        ' replaced last, after the BsupE setter has set Bvesp on the new object's own ground
-        ' instance. bDefault is not copied, so it stays 1.
+        ' replaced right after the BsupE setter has set Bvesp on the new object's own ground
+        ' instance, so the later setters recalculate with it. bDefault is not copied, so it stays 1.
         Return New ClsCondSup(mClima) With {
             .Bcc = mBcc,
             .TipoCalcSup = mTipoCalcSup,
@@ -84,11 +84,11 @@ Public Class ClsCondSup
             .RicAria1 = mRicAria1,
             .BsupI = mBsupI,
             .BsupE = mBsupE,
+            .controTerra = controTerra.Clone,
             .Orient = mOrient,
             .Up = mUp,
-            .Btr = mBtr,
             .TipoAmbNrisc = mTipoAmbNrisc,
-            .controTerra = controTerra.Clone
+            .Btr = mBtr
         }
     End Function
 
@@ -933,13 +933,13 @@ Public Class ClsCondSup
         ' recalculation for all loaded fields.
         dr.Close()
 
-        'ricalcola i Dp della classe di umidità e i fattori di temperatura
-        IndClass = mIndClass
-
         If mBsupE = 2 Or mBsupE = 3 Then
             'Cerco il tipo di terra in Cond Inf
             controTerra.Apri(cnn, ID, 0)
         End If
+
+        'ricalcola i Dp della classe di umidità e i fattori di temperatura
+        IndClass = mIndClass
     End Sub
 
     ''' <summary>
@@ -994,13 +994,13 @@ Public Class ClsCondSup
         End Try
         dr.Close()
 
-        'ricalcola i Dp della classe di umidità e i fattori di temperatura
-        IndClass = mIndClass
-
         If mBsupE = 2 Or mBsupE = 3 Then
             'Cerco il tipo di terra in Cond Inf
             controTerra.Apri(cnn, ID, 0)
         End If
+
+        'ricalcola i Dp della classe di umidità e i fattori di temperatura
+        IndClass = mIndClass
     End Sub
 
     Public Sub Salva(ByVal cnn As SQLiteConnection, ByVal ID As Integer)
