@@ -94,18 +94,19 @@ Public Class ClsElemTerra
         ' stays 0, and the fields not yet read keep their previous values.
         U = 0.0#
         Try
-            Dim rec As OleDb.OleDbDataReader = cmd.ExecuteReader
-            rec.Read()
-            Descr = rec("descr").ToString
-            Spess = rec("spess")
-            Chi = rec("chi")
-            U = rec("U")
-            Area = rec("area")
-            P = rec("P")
-            Z = rec("Z")
-            H = rec("H")
-            Alpha = rec("Alpha")
-            rec.Close()
+            Using rec As OleDb.OleDbDataReader = cmd.ExecuteReader
+                rec.Read()
+                Descr = rec("descr").ToString
+                Spess = rec("spess")
+                Chi = rec("chi")
+                U = rec("U")
+                Area = rec("area")
+                P = rec("P")
+                Z = rec("Z")
+                H = rec("H")
+                Alpha = rec("Alpha")
+                rec.Close()
+            End Using
         Catch ex As Exception
         End Try
     End Sub
@@ -113,18 +114,19 @@ Public Class ClsElemTerra
         Dim cmd As New SQLite.SQLiteCommand("SELECT * FROM terraElem WHERE ID=" & ID & " AND IDterr=" & IDterr & " AND tipoPar=" & tipoPar, cnn)
         U = 0.0#
         Try
-            Dim rec As SQLite.SQLiteDataReader = cmd.ExecuteReader
-            rec.Read()
-            Descr = rec("descr").ToString
-            Spess = rec("spess")
-            Chi = rec("chi")
-            U = rec("U")
-            Area = rec("area")
-            P = rec("P")
-            Z = rec("Z")
-            H = rec("H")
-            Alpha = rec("Alpha")
-            rec.Close()
+            Using rec As SQLite.SQLiteDataReader = cmd.ExecuteReader
+                rec.Read()
+                Descr = rec("descr").ToString
+                Spess = rec("spess")
+                Chi = rec("chi")
+                U = rec("U")
+                Area = rec("area")
+                P = rec("P")
+                Z = rec("Z")
+                H = rec("H")
+                Alpha = rec("Alpha")
+                rec.Close()
+            End Using
         Catch ex As Exception
         End Try
     End Sub
