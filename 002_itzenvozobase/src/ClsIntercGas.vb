@@ -39,11 +39,12 @@ Public Class ClsIntercGas
         Try
             cmd.ExecuteNonQuery()
         Catch ex As Exception
-            ' When the table is missing it is created, and the insert is not repeated here. Any
+            ' When the table is missing it is created, and the insert is repeated. Any
             ' other error is treated as the old IDfin column: it is renamed, the insert is
-            ' retried, and failures there are ignored.
+            ' retried, and failures there raise the original error.
             If ex.Message Like "*no such table*" Then
                 CreaTab(cnn)
+                cmd.ExecuteNonQuery()
             Else
 
                 Try
@@ -51,6 +52,7 @@ Public Class ClsIntercGas
                     cmd2.ExecuteNonQuery()
                     cmd.ExecuteNonQuery()
                 Catch
+                    Throw ex
                 End Try
             End If
 
@@ -90,8 +92,8 @@ Public Class ClsIntercGas
         If DR.HasRows Then
             DR.Read()
             Apri(DR)
-            DR.Close()
         End If
+        DR.Close()
     End Sub
     Public Sub Apri(ByVal cnn As SQLite.SQLiteConnection, ID As Integer, nr As Integer)
         Dim cmd As New SQLite.SQLiteCommand
@@ -110,8 +112,8 @@ Public Class ClsIntercGas
         If DR.HasRows Then
             DR.Read()
             Apri(DR)
-            DR.Close()
         End If
+        DR.Close()
     End Sub
     Public Sub Elimina(cnn As SQLite.SQLiteConnection, ID As Integer)
         Dim cmd As New SQLite.SQLiteCommand(String.Format("DELETE FROM finInterc WHERE ID={0}",
