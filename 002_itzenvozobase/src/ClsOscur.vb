@@ -26,10 +26,11 @@ Public Class ClsOscur
         Try
             cmd.ExecuteNonQuery()
         Catch ex As Exception
-            ' When the table is missing it is created, and the insert is not repeated here. Other
-            ' errors trigger the IDfin rename and one retry, with failures ignored.
+            ' When the table is missing it is created and the insert is repeated. Other
+            ' errors trigger the IDfin rename and one retry; if that fails the original error is raised.
             If ex.Message Like "*no such table*" Then
                 CreaTab(cnn)
+                cmd.ExecuteNonQuery()
             Else
 
                 Try
@@ -37,6 +38,7 @@ Public Class ClsOscur
                     cmd2.ExecuteNonQuery()
                     cmd.ExecuteNonQuery()
                 Catch
+                    Throw ex
                 End Try
             End If
 
