@@ -146,6 +146,8 @@ Public Class ClsPareteBase
             'restituisco il valore letto se il nuovo è 0
             If spessLetti > 0 Then Me.mSpess = spessLetti
             If massaSupLetta > 0 Then Me.mMassaSup = massaSupLetta
+        Else
+            DR.Close()
         End If
     End Sub
     Public Overridable Sub Apri(ByVal cnn As OleDbConnection, ByVal tabella As String, ByVal tabellaMat As String, ByVal ID As Integer, ByVal IDpar As Integer, Optional ByVal ct As String = "")
@@ -180,6 +182,8 @@ Public Class ClsPareteBase
             'restituisco il valore letto se il nuovo è 0
             If spessLetti > 0 Then Me.mSpess = spessLetti
             If massaSupLetta > 0 Then Me.mMassaSup = massaSupLetta
+        Else
+            DR.Close()
         End If
     End Sub
     Public Overridable Sub Apri(ByVal DR As IDataReader)
@@ -539,6 +543,7 @@ Public Class ClsPareteIris
 		OUT.ChiInt = Me.mChiInt
 		OUT.SupEst = Me.SupEst.Clone
 		OUT.Lungh = Me.mLungh
+		OUT.Area = Me.mArea
 		Return OUT
 	End Function
 	Public Property Lungh As Double
