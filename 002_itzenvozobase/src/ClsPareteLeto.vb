@@ -99,7 +99,7 @@ Public Class ClsPareteLeto
         pLeto.MassaSup = mMassaSup
         pLeto.Area = mArea
         If materiali.Any() Then
-            CalcU()
+            pLeto.CalcU()
         End If
         pLeto.Rse = mRse
         pLeto.Rsi = mRsi
@@ -118,10 +118,9 @@ Public Class ClsPareteLeto
         pLeto.UanteOp = UanteOp
         pLeto.isolante = isolante
         pLeto.indDB = indDB
-        ' Each write goes through the default property, which resums Area over all slots. The
-        ' clone's final Area is that sum, replacing the value copied above.
+        ' Slots are copied straight into the array, so the clone keeps the Area copied above.
         For i As Integer = 0 To 8
-            pLeto.AreeOrient(i) = mAreeOrient(i)
+            pLeto.mAreeOrient(i) = mAreeOrient(i)
         Next
         pLeto.Ombre = Ombre.Clone()
         Return pLeto
@@ -211,7 +210,7 @@ Public Class ClsPareteLeto
         Dim sSQL As String = "SELECT * FROM parOrient WHERE IDpar=" & ID & " ORDER BY orient"
         Dim cmd As OleDbCommand = New OleDbCommand(sSQL, cnn)
         Try
-            Dim dr As OleDbDataReader = cmd.ExecuteReader
+            Using dr As OleDbDataReader = cmd.ExecuteReader
             ' With no rows the method returns before resetting mArea, so Area keeps whatever it
             ' held before the call.
             If Not dr.HasRows Then Return
@@ -220,6 +219,7 @@ Public Class ClsPareteLeto
                 ApriOrient(dr)
             Loop
             dr.Close()
+            End Using
         Catch
         End Try
     End Sub
@@ -262,7 +262,7 @@ Public Class ClsPareteLeto
         Dim sSQL As String = "SELECT * FROM parOrient WHERE IDpar=" & ID & " ORDER BY orient"
         Dim cmd As SQLiteCommand = New SQLiteCommand(sSQL, cnn)
         Try
-            Dim dr As SQLiteDataReader = cmd.ExecuteReader
+            Using dr As SQLiteDataReader = cmd.ExecuteReader
             If dr IsNot Nothing Then
                 Dim i As Integer = 0
                 mArea = 0
@@ -278,6 +278,7 @@ Public Class ClsPareteLeto
                     i += 1
                 Loop
             End If
+            End Using
         Catch
         End Try
     End Sub
@@ -599,14 +600,11 @@ Public Class ClsPareteLeto
     Public Sub SalvaOrient(ByVal cnn As OleDbConnection, ByVal ID As Integer)
         Dim cmd As OleDbCommand = New OleDbCommand("", cnn)
         For i As Integer = 0 To 8
-            ' Only slots with a positive area are written, with their shading. A slot set back to
-            ' zero keeps its previously stored area and shading.
-            If mAreeOrient(i) > 0 Then
-                Ombre.Salva(cnn, ID, i)
-                cmd.CommandText = "UPDATE parOrient SET area=" & VirgPunto(mAreeOrient(i).ToString) _
-                                    & " WHERE IDpar=" & ID & " AND orient=" & i.ToString
-                cmd.ExecuteNonQuery()
-            End If
+            ' All nine slots are written with their shading, zeros included.
+            Ombre.Salva(cnn, ID, i)
+            cmd.CommandText = "UPDATE parOrient SET area=" & VirgPunto(mAreeOrient(i).ToString) _
+                                & " WHERE IDpar=" & ID & " AND orient=" & i.ToString
+            cmd.ExecuteNonQuery()
         Next
     End Sub
 
