@@ -352,7 +352,7 @@ Public Class ClsPareteTermica
                             ' m.Res was already added above, so adding the difference swaps it for
                             ' the weakly ventilated value in the winter total.
                             mRes += m.resDebVent - m.Res
-                            mResEst += m.resDebVentEst - m.ResEst
+                            mResEst += m.resDebVentEst
                         End If
                     Case 2 ' molto ventilate resistenza liminare
                         ' A strongly ventilated gap discards everything outside it. The totals
