@@ -195,12 +195,13 @@ Public Class ClsSupEsterna
         'apro (ed eseguo) il COMMAND
         Dim cmd As New OleDbCommand(sSQL, cnn)
 
-        ' The outcome is decided from the exception text. Only a message containing "no such
-        ' table" leads to creating the table. Any other failure is treated as missing columns.
+        ' The outcome is decided from the exception text and a read of the table. A message
+        ' containing "no such table", or a table that cannot be read, leads to creating the table.
+        ' Any other failure is treated as missing columns.
         Try
             cmd.ExecuteNonQuery()
         Catch ex As Exception
-            If ex.Message Like "*no such table*" Then
+            If ex.Message Like "*no such table*" OrElse Not TabellaEsiste(cnn, tabella) Then
                 'creo la tabella
                 CreaTabella(cnn, tabella)
                 cmd.CommandText = String.Format("INSERT INTO {0} (ID, IDpar, azienda, nome, codice, indCol, alpha, bIrr, eps) VALUES ({1},{2},'{3}','{4}','{5}',{6}, {7},{8}, {9})", tabella, ID, IDpar, ZenvozoUtil.Apo2(azienda), ZenvozoUtil.Apo2(nome), ZenvozoUtil.Apo2(codice), mIndCol, ZenvozoUtil.VirgPunto(mAlpha.ToString), bIrr, ZenvozoUtil.VirgPunto(mEps.ToString))
@@ -251,8 +252,8 @@ Public Class ClsSupEsterna
                 End Try
 
                 'riprovo a scrivere allora
-                cmd.CommandText = String.Format("UPDATE {0} SET indCol={1}, alpha={2}, bIrr={3}, eps={4} WHERE ID={5} AND IDpar={6}", tabella, mIndCol, ZenvozoUtil.VirgPunto(mAlpha.ToString), bIrr, ZenvozoUtil.VirgPunto(mEps.ToString), ID, IDpar)
-                ' The retry is always an UPDATE, whatever bPar is.
+                cmd.CommandText = sSQL
+                ' The retry repeats the first write, INSERT or UPDATE according to bPar.
                 cmd.ExecuteNonQuery()
 
             End If
@@ -305,9 +306,13 @@ Public Class ClsSupEsterna
                 cmd.ExecuteNonQuery()
             Catch
             End Try
-            ' Every row in the table gets empty strings in all three text columns, not NULL,
+            ' Rows with NULL in a text column get an empty string there, other values are kept,
             ' before this record's values are written.
-            cmd.CommandText = String.Format("UPDATE {0} SET azienda='', nome='', codice=''", tabella)
+            cmd.CommandText = String.Format("UPDATE {0} SET azienda='' WHERE azienda IS NULL", tabella)
+            cmd.ExecuteNonQuery()
+            cmd.CommandText = String.Format("UPDATE {0} SET nome='' WHERE nome IS NULL", tabella)
+            cmd.ExecuteNonQuery()
+            cmd.CommandText = String.Format("UPDATE {0} SET codice='' WHERE codice IS NULL", tabella)
             cmd.ExecuteNonQuery()
 
             'riprovo a scrivere allora
@@ -387,7 +392,7 @@ Public Class ClsSupEsterna
                 End Try
 
                 'riprovo a scrivere allora
-                cmd.CommandText = String.Format("UPDATE {0} SET indCol={1}, alpha={2}, bIrr={3}, eps={4} WHERE ID={5} AND IDpar={6}", tabella, mIndCol, ZenvozoUtil.VirgPunto(mAlpha.ToString), bIrr, ZenvozoUtil.VirgPunto(mEps.ToString), ID, IDpar)
+                cmd.CommandText = sSQL
                 cmd.ExecuteNonQuery()
 
             End If
@@ -433,7 +438,11 @@ Public Class ClsSupEsterna
                 cmd.ExecuteNonQuery()
             Catch
             End Try
-            cmd.CommandText = String.Format("UPDATE {0} SET azienda='', nome='', codice=''", tabella)
+            cmd.CommandText = String.Format("UPDATE {0} SET azienda='' WHERE azienda IS NULL", tabella)
+            cmd.ExecuteNonQuery()
+            cmd.CommandText = String.Format("UPDATE {0} SET nome='' WHERE nome IS NULL", tabella)
+            cmd.ExecuteNonQuery()
+            cmd.CommandText = String.Format("UPDATE {0} SET codice='' WHERE codice IS NULL", tabella)
             cmd.ExecuteNonQuery()
 
             'riprovo a scrivere allora
@@ -488,4 +497,13 @@ Public Class ClsSupEsterna
         cmPrep.ExecuteNonQuery()
 
     End Sub
+
+    Private Function TabellaEsiste(cnn As OleDbConnection, tabella As String) As Boolean
+        Try
+            Call New OleDbCommand(String.Format("SELECT * FROM {0} WHERE 0=1", tabella), cnn).ExecuteNonQuery()
+            Return True
+        Catch
+            Return False
+        End Try
+    End Function
 End Class
