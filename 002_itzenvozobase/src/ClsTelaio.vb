@@ -49,6 +49,7 @@ Public Class ClsTelaio
         Catch ex As Exception
             If ex.Message Like "*no such table*" Then
                 CreaTab(cnn)
+                cmd.ExecuteNonQuery()
             Else
                 ' Any insert failure other than a missing table is taken as an older table whose
                 ' key column is still IDfin.
@@ -154,8 +155,8 @@ mTipoDato, ID)
         If DR.HasRows Then
             DR.Read()
             Apri(DR)
-            DR.Close()
         End If
+        DR.Close()
     End Sub
     Public Sub Apri(cnn As SQLite.SQLiteConnection, ID As Integer)
         Dim cmd As New SQLite.SQLiteCommand
@@ -172,8 +173,8 @@ mTipoDato, ID)
         If DR.HasRows Then
             DR.Read()
             Apri(DR)
-            DR.Close()
         End If
+        DR.Close()
     End Sub
 
     Public Sub Elimina(cnn As SQLite.SQLiteConnection, ID As Integer)
