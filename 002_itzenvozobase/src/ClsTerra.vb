@@ -26,6 +26,7 @@ Public Class ClsTerra
         Dim tmp As New ClsTerra(mBvesp)
         With tmp
             .descr = descr
+            .Bg = mBg
             .Pavimento = Pavimento.Clone
             ' The constructor adds a default wall; it is cleared so the copy holds only cloned
             ' walls.
@@ -448,6 +449,7 @@ Public Class ClsTerra
                     tmp.Apri(cnn, ID, IDterr, DR("tipoPar"))
                 End While
             End If
+            DR.Close()
         Else
             ' Siamo nei vecchi progetti
             Try
@@ -568,8 +570,9 @@ Public Class ClsTerra
     ' Apri la vecchia geometria semplificata
     Public Sub Apri(ByVal cnn As SQLiteConnection, ByVal ID As Integer)
         Dim cmm As New SQLiteCommand("SELECT * FROM terreno WHERE IDponte=" & ID, cnn)
+        Dim dr As SQLiteDataReader = Nothing
         Try
-            Dim dr As SQLiteDataReader = cmm.ExecuteReader()
+            dr = cmm.ExecuteReader()
             If Not dr.HasRows Then Exit Sub
             dr.Read()
             mTerra.ID = dr("IDterr")
@@ -591,17 +594,21 @@ Public Class ClsTerra
             mTerra.Mu = dr("mu")
             dr.Close()
         Catch
+        Finally
+            If dr IsNot Nothing Then dr.Close()
+            cmm.Dispose()
         End Try
     End Sub
     ' Apri la vecchia geometria semplificata
     Public Sub Apri(cnn As OleDb.OleDbConnection, ByVal ID As Integer)
         Dim cmm As New OleDb.OleDbCommand("SELECT * FROM terreno WHERE IDponte=" & ID, cnn)
+        Dim dr As OleDb.OleDbDataReader = Nothing
         Try
-            Dim dr As OleDb.OleDbDataReader = cmm.ExecuteReader()
+            dr = cmm.ExecuteReader()
             If dr Is Nothing Then Exit Sub
             If dr.IsClosed Then Exit Sub
 
-            dr.Read()
+            If Not dr.Read() Then Exit Sub
             mTerra.ID = dr("IDterr")
             Try
                 Pavimento.Area = dr("area")
@@ -622,6 +629,9 @@ Public Class ClsTerra
             dr.Close()
         Catch ex As Exception
 
+        Finally
+            If dr IsNot Nothing Then dr.Close()
+            cmm.Dispose()
         End Try
 
     End Sub
@@ -679,6 +689,7 @@ Public Class ClsTerra
                     tmp.Apri(cnn, ID, IDterr, dr("tipoPar"))
                 End While
             End If
+            dr.Close()
         Else
             ' Siamo nei vecchi progetti
             Try
@@ -808,7 +819,7 @@ Public Class ClsTerra
                           mTipoTerr & "," & ZenvozoUtil.VirgPunto(mTerra.Lambda.ToString) & ")"
             cmm.ExecuteNonQuery()
         Catch ocl As Exception
-
+            MessageBox.Show(ocl.Message)
         End Try
         ' Ventilation and screen data exist only in the crawl space case.
         If mBvesp = 1 Then
@@ -864,7 +875,7 @@ Public Class ClsTerra
                               mTipoTerr & "," & ZenvozoUtil.VirgPunto(mTerra.Lambda.ToString) & ")"
             cmm.ExecuteNonQuery()
         Catch ocl As Exception
-
+            MessageBox.Show(ocl.Message)
         End Try
         If mBvesp = 1 Then
             ' Unlike the SQLite variant, a failure here propagates to the caller.
