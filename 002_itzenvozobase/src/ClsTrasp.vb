@@ -58,6 +58,7 @@ Public Class ClsTrasp
             ' renamed to ID before the insert is retried. Errors in that retry are ignored.
             If ex.Message Like "*no such table*" Then
                 CreaTab(cnn)
+                cmd.ExecuteNonQuery()
             Else
                 Try
                     Dim cmdRen As New SQLiteCommand("ALTER TABLE finTrasp RENAME COLUMN IDfin TO ID", cnn)
@@ -78,10 +79,14 @@ Public Class ClsTrasp
             cmd.ExecuteNonQuery()
         End Try
         Try
-            ' If the g column is missing, the solar factor is silently not stored.
             cmd.CommandText = String.Format("UPDATE finTrasp SET g={0} WHERE ID={1}", ZenvozoUtil.VirgPunto(mGgln.ToString), ID)
             cmd.ExecuteNonQuery()
         Catch
+            ' Tables without g get the column on the first failed update.
+            cmd.CommandText = "ALTER TABLE finTrasp ADD g DOUBLE DEFAULT 0"
+            cmd.ExecuteNonQuery()
+            cmd.CommandText = String.Format("UPDATE finTrasp SET g={0} WHERE ID={1}", ZenvozoUtil.VirgPunto(mGgln.ToString), ID)
+            cmd.ExecuteNonQuery()
         End Try
         Try
             cmd.CommandText = String.Format("UPDATE finTrasp SET bCalcU={0}, bCalcG={1} WHERE ID={2}", bCalcU, bCalcG, ID)
@@ -122,7 +127,10 @@ Public Class ClsTrasp
         ' The Incl setter runs CalcU with the panes currently held, before they are loaded; the
         ' stored g and Ug read next override its results.
         Incl = CDbl(DR("incl"))
-        Ggln = CDbl(DR("g"))
+        Try
+            Ggln = CDbl(DR("g"))
+        Catch
+        End Try
         U = CDbl(DR("Ug"))
         ' A stored area of zero or less leaves the current area unchanged.
         If CDbl(DR("Ag")) > 0 Then Area = CDbl(DR("Ag"))
@@ -169,6 +177,8 @@ Public Class ClsTrasp
                 IntGas(CInt(reader("nr"))).Apri(reader)
             End While
             reader.Close()
+        Else
+            reader.Close()
         End If
     End Sub
     Public Sub Apri(ByVal cnn As SQLiteConnection, ByVal ID As Integer)
@@ -212,6 +222,8 @@ Public Class ClsTrasp
             While reader.Read
                 IntGas(CInt(reader("nr"))).Apri(cnn, ID, CInt(reader("nr")))
             End While
+            reader.Close()
+        Else
             reader.Close()
         End If
     End Sub
@@ -273,6 +285,9 @@ Public Class ClsTrasp
             For i As Integer = 1 To 2
                 .IntGas(i) = mIntGas(i).Clone
             Next
+            .mTau = mTau
+            .mq = mq
+            .mRsi = mRsi
         End With
         Return t
     End Function
