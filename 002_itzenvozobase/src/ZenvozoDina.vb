@@ -170,6 +170,8 @@ Public NotInheritable Class ZenvozoDina
 
         End If
 
+        f.Dispose()
+        sf.Dispose()
 
         If indMese = 0 Then
             ' Hours 1 and 8760 fall on the two borders, so the width covers 8759 intervals.
