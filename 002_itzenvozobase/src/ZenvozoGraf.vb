@@ -51,8 +51,11 @@ Public NotInheritable Class ZenvozoGraf
 
         gr.InterpolationMode = InterpolationMode.HighQualityBicubic
         gr.DrawImage(Img, 0, 0, w, h)
+        gr.Dispose()
 
-        Return CType(bmp.Clone, System.Drawing.Image)
+        Dim res As System.Drawing.Image = CType(bmp.Clone, System.Drawing.Image)
+        bmp.Dispose()
+        Return res
 
     End Function
 
@@ -90,6 +93,9 @@ Public NotInheritable Class ZenvozoGraf
         gr.DrawImage(Img, 0, 0, pixW, pixH)
 
         bmp.Save(temp, Imaging.ImageFormat.Jpeg)
+        gr.Dispose()
+        bmp.Dispose()
+        Img.Dispose()
 
         Return (temp)
 
@@ -197,6 +203,7 @@ Public NotInheritable Class ZenvozoGraf
 
         Dim bmp As New Bitmap(L, H)
         Dim Gr As System.Drawing.Graphics = System.Drawing.Graphics.FromImage(bmp)
+        Try
 
         Dim nOrient As Integer
 
@@ -207,7 +214,9 @@ Public NotInheritable Class ZenvozoGraf
         End If
 
         If Not pic Is Nothing Then
+            Dim oldImg As System.Drawing.Image = pic.Image
             pic.Image = Nothing
+            If Not oldImg Is Nothing Then oldImg.Dispose()
         End If
 
         Dim lMat = par.materiali
@@ -260,11 +269,11 @@ Public NotInheritable Class ZenvozoGraf
                             PosY += PosWY
                         Case -1
                             If mat.bUte = 1 Then
-                                Gr.FillRectangle(br1, PosX, H - bSopra - PosY - PosWY, PosWX, PosWY)
+                                Gr.FillRectangle(br1, PosX, H - bSotto + bSopra - PosY - PosWY, PosWX, PosWY)
                             Else
-                                Gr.FillRectangle(br, PosX, H - bSopra - PosY - PosWY, PosWX, PosWY)
+                                Gr.FillRectangle(br, PosX, H - bSotto + bSopra - PosY - PosWY, PosWX, PosWY)
                             End If
-                            Gr.DrawRectangle(System.Drawing.Pens.Black, PosX, H - bSopra - PosY - PosWY, PosWX, PosWY)
+                            Gr.DrawRectangle(System.Drawing.Pens.Black, PosX, H - bSotto + bSopra - PosY - PosWY, PosWX, PosWY)
                             PosY += PosWY
                         Case Else
                             If mat.bUte = 1 Then
@@ -294,11 +303,12 @@ Public NotInheritable Class ZenvozoGraf
                     bmp.Save(sFile, Imaging.ImageFormat.Png)
                 End If
 
-                Gr.Dispose()
-                bmp.Dispose()
-
             End If
         End With
+        Finally
+            Gr.Dispose()
+            bmp.Dispose()
+        End Try
     End Sub
 
     ''' <summary>
@@ -343,7 +353,7 @@ Public NotInheritable Class ZenvozoGraf
                             g.DrawString(i.ToString, f, Brushes.Black, L - bDx, PosY + PosWY / 2 - f.Size)
                             PosY += PosWY
                         Case -1
-                            g.DrawString(i.ToString, f, Brushes.Black, L - bDx, H - bSopra - PosY - PosWY / 2 - f.Size / 2)
+                            g.DrawString(i.ToString, f, Brushes.Black, L - bDx, H - bSotto + bSopra - PosY - PosWY / 2 - f.Size / 2)
                             PosY += PosWY
                         Case Else
                             g.DrawString(i.ToString, f, Brushes.Black, PosX + PosWX / 2 - f.Size / 2, H - bSotto - f.Size)
@@ -354,6 +364,7 @@ Public NotInheritable Class ZenvozoGraf
                 g.Flush()
             End If
         End With
+        f.Dispose()
     End Sub
 
     ''' <summary>
