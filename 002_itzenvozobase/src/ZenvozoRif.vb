@@ -294,8 +294,8 @@ Public NotInheritable Class ZenvozoRif
 
     ''' <summary>
     ''' This overload takes bInterv and sv rather than a row; bInterv = 2 gives the values of mH1T
-    ''' row 3. Ranges are inclusive and the first match wins. So sv = 0.4 gives the top value (0.8
-    ''' in zones A-D) and sv = 0.7 the middle one, each taking the row after the one RigaSV picks. A
+    ''' row 3. sv of 0.7 and above gives the lowest value, 0.4 up to 0.7 the middle one and 0 up to
+    ''' 0.4 the top value (0.8 in zones A-D), matching the rows RigaSV picks. A
     ''' negative sv falls to Case Else, and an unknown zone returns 0.
     ''' </summary>
     Public Shared Function H1Tlim(bInterv As Byte, ZC As String, sv As Double) As Double
@@ -318,46 +318,56 @@ Public NotInheritable Class ZenvozoRif
             Select Case (ZC)
                 Case "A", "B"
                     Select Case sv
-                        Case 0 To 0.4
-                            Ris = 0.8
-                        Case 0.4 To 0.7
+                        Case Is >= 0.7
+                            Ris = 0.58
+                        Case Is >= 0.4
                             Ris = 0.63
+                        Case Is >= 0
+                            Ris = 0.8
                         Case Else
                             Ris = 0.58
                     End Select
                 Case "C"
                     Select Case sv
-                        Case 0 To 0.4
-                            Ris = 0.8
-                        Case 0.4 To 0.7
+                        Case Is >= 0.7
+                            Ris = 0.55
+                        Case Is >= 0.4
                             Ris = 0.6
+                        Case Is >= 0
+                            Ris = 0.8
                         Case Else
                             Ris = 0.55
                     End Select
                 Case "D"
                     Select Case sv
-                        Case 0 To 0.4
-                            Ris = 0.8
-                        Case 0.4 To 0.7
+                        Case Is >= 0.7
+                            Ris = 0.53
+                        Case Is >= 0.4
                             Ris = 0.58
+                        Case Is >= 0
+                            Ris = 0.8
                         Case Else
                             Ris = 0.53
                     End Select
                 Case "E"
                     Select Case sv
-                        Case 0 To 0.4
-                            Ris = 0.75
-                        Case 0.4 To 0.7
+                        Case Is >= 0.7
+                            Ris = 0.5
+                        Case Is >= 0.4
                             Ris = 0.55
+                        Case Is >= 0
+                            Ris = 0.75
                         Case Else
                             Ris = 0.5
                     End Select
                 Case "F"
                     Select Case sv
-                        Case 0 To 0.4
-                            Ris = 0.7
-                        Case 0.4 To 0.7
+                        Case Is >= 0.7
+                            Ris = 0.48
+                        Case Is >= 0.4
                             Ris = 0.53
+                        Case Is >= 0
+                            Ris = 0.7
                         Case Else
                             Ris = 0.48
                     End Select
