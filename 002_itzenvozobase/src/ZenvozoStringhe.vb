@@ -56,8 +56,8 @@ Public NotInheritable Class ZenvozoStringhe
         If base.EndsWith(")") AndAlso Char.IsDigit(CChar(base.Substring(base.Length - 2))) Then
             ' Strips an existing suffix so the new number replaces it rather than nesting:
             ' "Muro(2)" reduces to "Muro".
-            base = base.Substring(0, base.Length - 3)
-            ' With a two-digit suffix, removing three characters leaves "Muro(" from "Muro(12)",
+            base = base.Substring(0, base.Length - 1).TrimEnd("0123456789".ToCharArray())
+            ' Removing the closing bracket and all trailing digits leaves "Muro(" from "Muro(12)",
             ' so the bracket is trimmed here too.
             If base.EndsWith("(") Then base = base.Substring(0, base.Length - 1)
         End If
