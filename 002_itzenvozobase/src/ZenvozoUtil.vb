@@ -9,9 +9,9 @@ Public NotInheritable Class ZenvozoUtil
         Dim oreCum As Integer = 0
         Dim anni As Integer = 0
         Dim mese As Integer = 0
-        ' The test is strictly greater than, so 8760 stays in the first year and is handled by the
-        ' month-13 path below.
-        Do While ore > 8760
+        ' The test includes 8760, so an exact multiple of 8760 starts the next year at 1 January
+        ' 00:00.
+        Do While ore >= 8760
             anni = anni + 1
             ore = ore - 8760
         Loop
@@ -29,9 +29,9 @@ Public NotInheritable Class ZenvozoUtil
         oreCum = oreCum - GiorniMese(mese) * 24
         Dim giorno As Integer = (ore - oreCum) \ 24 + 1
         Dim ora As Integer = ore - oreCum - (giorno - 1) * 24
-        ' An hour count of exactly 8760 makes the month loop run to month 13, for which GiorniMese
-        ' returns 31. Forcing month 1 here maps that hour to 1 January 00:00 of the same offset
-        ' year instead of an invalid month.
+        ' An hour count of exactly 8760 would make the month loop run to month 13, for which
+        ' GiorniMese returns 31. The year loop above already reduces it to 0, and forcing month 1
+        ' here keeps an invalid month from being used.
         If ore = 8760 Then
             meseData = 1
         End If
