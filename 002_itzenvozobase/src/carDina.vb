@@ -266,7 +266,7 @@ Public Class ClsCarDina
     Try
       cmd.ExecuteNonQuery()
     Catch ex As Exception
-      If ex.Message Like "**" Then
+      If ex.Message Like "*no such table*" Then
         CreaTabella(cnn)
       End If
     End Try
@@ -595,14 +595,14 @@ Public Class ClsCarDina
     Dim win As Double = W(ur)
     Dim wMax As Double = mW100
     If mTipoUM = 1 Then  '%vol
-      win *= rhoMat
-      wMax *= rhoMat
-    Else
-      ' Mass content is scaled by 1000 and volume content by rhoMat.
       win *= 1000
       wMax *= 1000
+    Else
+      ' Mass content is scaled by rhoMat and volume content by 1000.
+      win *= rhoMat
+      wMax *= rhoMat
     End If
-    ' At win = wMax the exponent term is 1. With defaults (mass) wMax = 250 and Dw =
+    ' At win = wMax the exponent term is 1. With volume content and default W100, wMax = 250 and Dw =
     ' 3.8·(0.1/250)² ≈ 6.1e-7. At half of wMax it is about 0.032 times that.
     Dw = 3.8 * (mA / wMax) ^ 2 * 1000 ^ ((win / wMax) - 1)
   End Function
@@ -630,12 +630,12 @@ Public Class ClsCompl
   End Function
 
   Function Argom() As Double
-    ' Math.Atan keeps the result between −π/2 and π/2, and Re = 0 gives π/2 whatever the sign of
+    ' Math.Atan2 gives the result between −π and π, and Re = 0 gives π/2 whatever the sign of
     ' Im.
     If Me.Re = 0 Then
       Argom = Math.PI / 2
     Else
-      Argom = Math.Atan(Me.Im / Me.Re)
+      Argom = Math.Atan2(Me.Im, Me.Re)
     End If
   End Function
 
