@@ -54,6 +54,7 @@ Public Class ClsGiunto
         Catch ex As Exception
             If ex.Message Like "*no such table*" Then
                 CreaTab(cnn, tab)
+                cmd.ExecuteNonQuery()
             Else
 
                 Try
@@ -67,6 +68,7 @@ Public Class ClsGiunto
                     cmd2.ExecuteNonQuery()
                     cmd.ExecuteNonQuery()
                 Catch
+                    Throw ex
                 End Try
             End If
         End Try
@@ -139,8 +141,8 @@ Public Class ClsGiunto
         If DR.HasRows Then
             DR.Read()
             Apri(DR)
-            DR.Close()
         End If
+        DR.Close()
     End Sub
     Public Sub Apri(ByVal cnn As SQLite.SQLiteConnection, ID As Integer, ti As Byte)
         Dim cmd As New SQLite.SQLiteCommand
@@ -167,8 +169,8 @@ Public Class ClsGiunto
         If DR.HasRows Then
             DR.Read()
             Apri(DR)
-            DR.Close()
         End If
+        DR.Close()
     End Sub
 
     ''' <summary>
@@ -198,12 +200,14 @@ Public Class ClsGiunto
     ''' </summary>
     Public Sub ApriOrient(DR As IDataReader)
         Try
-            mLunghTot = 0
             Dim i As Integer
             i = DR("orient")
             mLungh(i) = DR("lungh")
             mPerc(i) = DR("perc")
-            mLunghTot += mLungh(i) * mPerc(i)
+            mLunghTot = 0
+            For j As Integer = 0 To 8
+                mLunghTot += mLungh(j) * mPerc(j)
+            Next
         Catch
         End Try
     End Sub
@@ -238,6 +242,7 @@ Public Class ClsGiunto
                     cmd2.ExecuteNonQuery()
                     cmd.ExecuteNonQuery()
                 Catch
+                    Throw ex
                 End Try
             End If
         End Try
