@@ -89,7 +89,7 @@ Public Class ClsMateriale
         ' branches and the colour default see it. Spess comes before Lambda, Rho and C, and the
         ' later setters recompute mRes, mMatr and mNd from the full data. The mTcp, mCp and mCpDec
         ' arrays are not carried over.
-        Return New ClsMateriale With {.cat = cat, .descr = descr, .descrMulti = descrMulti, .Spess = mSpess, .B = mB, .Lambda = mLambda, .Rho = mRho, .C = mC, .Mu = mMu,
+        Return New ClsMateriale With {.cat = cat, .resDebVent = resDebVent, .resDebVentEst = resDebVentEst, .descr = descr, .descrMulti = descrMulti, .Spess = mSpess, .B = mB, .Lambda = mLambda, .Rho = mRho, .C = mC, .Mu = mMu,
                                         .Orient = mOrient, .EpsEst = mEpsEst, .EpsInt = mEpsInt, .Vent = mVent, .areaVent = areaVent,
                                         .bUte = bUte, .azienda = azienda, .RigDin = mRigDin, .ID = ID, .Colore = mColore, .CarDina = CarDina.Clone}
     End Function
@@ -486,9 +486,12 @@ Public Class ClsMateriale
         Dim cmd As New OleDbCommand(sql, cnn)
         Dim rs As OleDbDataReader = cmd.ExecuteReader
         ' Assumes a matching row exists, since the result of Read is not checked.
-        rs.Read()
-        Me.Apri(rs)
-        rs.Close()
+        Try
+            rs.Read()
+            Me.Apri(rs)
+        Finally
+            rs.Close()
+        End Try
 
 
     End Sub
@@ -511,6 +514,7 @@ Public Class ClsMateriale
         Dim rs As SQLiteDataReader = cmd.ExecuteReader
         If Not rs.HasRows Then
             MessageBox.Show("Materiale non trovato")
+            rs.Close()
             Exit Sub
         End If
         rs.Read()
@@ -556,6 +560,11 @@ Public Class ClsMateriale
             End Try
             Try
                 areaVent = DR("areaVent")
+            Catch
+
+            End Try
+            Try
+                mB = DR("b")
             Catch
 
             End Try
@@ -859,6 +868,14 @@ Public Class ClsMateriale
                 azienda = "UTE"
             End If
         End If
+        If bUte <> 0 Then
+            Try
+                cmd.CommandText = String.Format("UPDATE {0} SET bUte={1} WHERE ID={2} AND IDpar={3} AND cat='{4}' AND nr={5}", tabella, bUte, ID, IDpar, Apo2(cat), nr)
+                cmd.ExecuteNonQuery()
+            Catch
+
+            End Try
+        End If
         If Not String.IsNullOrEmpty(azienda) Then
             Try
                 cmd.CommandText = String.Format("UPDATE {0} SET azienda='{1}' WHERE ID={2} AND IDpar={3} AND cat='{4}' AND nr={5}",
@@ -879,7 +896,7 @@ Public Class ClsMateriale
         If mB > 0 Then
             Try
                 cmd.CommandText = String.Format("UPDATE {0} SET b={1} WHERE ID={2} AND IDpar={3} AND cat='{4}' AND nr={5}",
-                                                tabella, mB, ID, IDpar, Apo2(cat), nr)
+                                                tabella, VirgPunto(mB.ToString), ID, IDpar, Apo2(cat), nr)
                 cmd.ExecuteNonQuery()
             Catch
                 Dim cmd1 As New SQLiteCommand(String.Format("ALTER TABLE {0} ADD b DOUBLE DEFAULT 0", tabella), cnn)
@@ -969,7 +986,7 @@ Public Class ClsMateriale
         cmd = New SQLiteCommand(String.Format("SELECT * FROM {0} WHERE cat='{1}' AND descr='{2}'", tabella, Apo2(cat), Apo2(descr)), cnn)
         rs = cmd.ExecuteReader
         If rs.HasRows Then
-            If MsgBox("Materiale presente in archivio, sovrascrivere?", MsgBoxStyle.YesNo, "Salva") = MsgBoxResult.No Then Exit Sub
+            If MsgBox("Materiale presente in archivio, sovrascrivere?", MsgBoxStyle.YesNo, "Salva") = MsgBoxResult.No Then rs.Close() : Exit Sub
             rs.Read()
             ID = rs("ID")
             rs.Close()
