@@ -196,8 +196,8 @@ Public Class FrmArchImp
             For I = 1 To N
                 ScriviPunto(I)
             Next
-            LblCurva.Text = "R_λ,b=" & curva.RlambdaB & "m²K/W, interasse=" & curva.Interasse & "mm"
         End If
+        LblCurva.Text = "R_λ,b=" & curva.RlambdaB & "m²K/W, interasse=" & curva.Interasse & "mm"
     End Sub
 
     Private Sub GrdCurve_CellClick(sender As Object, e As DataGridViewCellEventArgs) Handles GrdCurve.CellClick
