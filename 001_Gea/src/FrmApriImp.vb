@@ -31,7 +31,8 @@ Public Class FrmApriImp
         Try
             rd = cmd.ExecuteReader
         Catch ex As Exception
-            ' If the query fails, the grid stays empty and no message is shown.
+            ' If the query fails, the grid stays empty and the message is shown.
+            MessageBox.Show(ex.Message)
             Exit Sub
         End Try
 
