@@ -3291,6 +3291,7 @@ Public Class ClsPonteRD
         If dr.HasRows Then
             If Not bImp Then 'se non è importazione verifica se sovrascrivere
                 If MessageBox.Show("Elemento già presente. Sovrascrivere?", "Salva", MessageBoxButtons.YesNo) = DialogResult.No Then
+                    dr.Close()
                     Exit Sub
                 End If
             End If
