@@ -1155,7 +1155,7 @@ Public Class ClsFinestra
                     f.ShowDialog()
                     bSalva = f.R
                     f = Nothing
-                    If bSalva < 0 Then Exit Sub
+                    If bSalva < 0 Then DR.Close() : Exit Sub
                 ElseIf bSalva = 0 Then
                     'archivio modifica
                     If MessageBox.Show(String.Format("Elemento {0} già presente, sovrascrivere?", descr), "Salva", MessageBoxButtons.YesNo) = DialogResult.No Then
