@@ -1231,6 +1231,7 @@ Public Class clsGrafRD
                 x2 = x1 + mPonte.ParInf.materiali(i).Spess * mScala
                 Dim br As New SolidBrush(mPonte.ParInf.materiali(i).Colore)
                 DisegnaMat(g, bCol, br, x1, x2, y1, y2)
+                br.Dispose()
                 x1 = x2
             Next
         End If
@@ -1242,6 +1243,7 @@ Public Class clsGrafRD
             If mPonte.SolSx.Lungh > 0 Then
                 Dim br As New SolidBrush(mPonte.SolSx.materiali(j).Colore)
                 DisegnaMat(g, bCol, br, x1, x2, y1, y2)
+                br.Dispose()
             End If
 
             x1 = x2
@@ -1256,10 +1258,12 @@ Public Class clsGrafRD
 
 
                     DisegnaMat(g, bCol, br, x1, x2, y1, y2)
+                    br.Dispose()
 
                 Else
                     Dim br As New SolidBrush(mPonte.nodo.mat(j)(i).Colore)
                     DisegnaMat(g, bCol, br, x1, x2, y1, y2)
+                    br.Dispose()
                 End If
 
                 x1 = x2
@@ -1268,6 +1272,7 @@ Public Class clsGrafRD
                 x2 = x0 + wPix
                 Dim br As New SolidBrush(mPonte.SolDx.materiali(j).Colore)
                 DisegnaMat(g, bCol, br, x1, x2, y1, y2)
+                br.Dispose()
             End If
             y2 = y1
         Next
@@ -1279,6 +1284,7 @@ Public Class clsGrafRD
                 x2 = x1 + mPonte.ParSup.materiali(i).Spess * mScala
                 Dim br As New SolidBrush(mPonte.ParSup.materiali(i).Colore)
                 DisegnaMat(g, bCol, br, x1, x2, y1, y2)
+                br.Dispose()
                 x1 = x2
             Next
         End If
