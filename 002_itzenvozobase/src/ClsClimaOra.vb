@@ -285,6 +285,8 @@ Public Class ClsClimaOra
             End Try
             Dim cmd As New OleDbCommand("SELECT * FROM datiOrari WHERE sigla=? ORDER BY mese,giorno,ora", conn)
             cmd.Parameters.AddWithValue("@sigla", If(sig, ""))
+            dtRead = Nothing
+            Try
             dtRead = cmd.ExecuteReader()
             r = 1
             While dtRead.Read()
@@ -304,6 +306,10 @@ Public Class ClsClimaOra
             End While
             dtRead.Close()
             conn.Close()
+            Finally
+                If dtRead IsNot Nothing Then dtRead.Close()
+                conn.Close()
+            End Try
         End If
 
         ' The user source already has orientations, so only monthly means and degree days are
