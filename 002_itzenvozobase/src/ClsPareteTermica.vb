@@ -57,8 +57,8 @@ Public Class ClsPareteTermica
             .Area = Me.mArea
 
             If Me.materiali.Any Then
-                Me.CalcU()
-                Me.CalcF()
+                .CalcU()
+                .CalcF()
             End If
             ' The Rse and Rsi setters each run CalcU on the clone. Bint is assigned afterwards,
             ' and its CalcRs derives Rsi and Rse from Orient and Bint again. U is copied last and
