@@ -1048,13 +1048,11 @@ Public Class ClsFinestra
     Sub SalvaOrient(ByVal cnn As OleDb.OleDbConnection, ByVal ID As Integer)
         Dim Cmd As New OleDb.OleDbCommand("", cnn)
         For i As Integer = 0 To 8
-            ' This is UPDATE only, so finOrient rows must already exist. Orientations with count 0
-            ' are skipped here.
-            If mNr(i) > 0 Then
-                ombre.Salva(cnn, ID, i)
-                Cmd.CommandText = String.Format("UPDATE finOrient SET nr={0} WHERE ID={1} AND orient={2}", mNr(i), ID, i)
-                Cmd.ExecuteNonQuery()
-            End If
+            ' This is UPDATE only, so finOrient rows must already exist. All nine orientations are
+            ' written, zero counts included.
+            ombre.Salva(cnn, ID, i)
+            Cmd.CommandText = String.Format("UPDATE finOrient SET nr={0} WHERE ID={1} AND orient={2}", mNr(i), ID, i)
+            Cmd.ExecuteNonQuery()
         Next
     End Sub
     '------------------------------------------------------------------------------------
@@ -1203,7 +1201,7 @@ Public Class ClsFinestra
     Sub SalvaOrient(ByVal cnn As SQLite.SQLiteConnection, ByVal ID As Integer)
         ombre.Salva(cnn, ID)
         Dim Cmd As New SQLite.SQLiteCommand(cnn)
-        ' Unlike the OLE DB version, all nine orientations are written, including zero counts.
+        ' As in the OLE DB version, all nine orientations are written, including zero counts.
         For i As Integer = 0 To 8
             Cmd.CommandText = String.Format("UPDATE finOrient SET nr={0} WHERE ID={1} AND orient={2}", mNr(i), ID, i)
             Try
