@@ -94,8 +94,8 @@ Public Class ClsScherm
         If DR.HasRows Then
             DR.Read()
             Apri(DR)
-            DR.Close()
         End If
+        DR.Close()
     End Sub
     Sub Apri(ByVal cnn As SQLiteConnection, ByVal ID As Integer)
         Dim DR As SQLiteDataReader
@@ -120,8 +120,8 @@ Public Class ClsScherm
         If DR.HasRows Then
             DR.Read()
             Apri(DR)
-            DR.Close()
         End If
+        DR.Close()
     End Sub
     Sub Apri(ByVal DR As IDataReader)
         Try
