@@ -918,6 +918,8 @@ Public Class ClsFinestra
             ' Recomputed only after oscur and scherm are loaded, since both depend on them.
             CalcUcorr()
             CalcGglSh()
+        Else
+            DR.Close()
         End If
     End Sub
     '------------------------------------------------------------------------------------
@@ -968,6 +970,8 @@ Public Class ClsFinestra
 
             CalcUcorr()
             CalcGglSh()
+        Else
+            DR.Close()
         End If
     End Sub
     '------------------------------------------------------------------------------------
