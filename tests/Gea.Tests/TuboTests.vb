@@ -16,5 +16,11 @@ Public Class TuboTests
         Assert.Equal(v, tu.Vh, 6)
         Assert.Equal(r, tu.Rh, 6)
         Assert.Equal(r * 10 / 100, tu.PhTot, 6)
+        ' A loss per metre typed by the user counts at once, and is kept when the flow stops.
+        tu.Rh = 50
+        Assert.Equal(5.0, tu.PhTot, 9)
+        tu.Mh = 0
+        Assert.Equal(50.0, tu.Rh)
+        Assert.Equal(0.0, tu.PhTot)
     End Sub
 End Class
