@@ -121,6 +121,26 @@ Public Class PonteTests
         Assert.Equal(q, flusso(letto.Clone), 6)
     End Sub
 
+    ' Cells of no environment (-5) beside the solid on the left, right and bottom edges of the grid:
+    ' the section solves, and with one environment at 20 °C every node is at 20 °C.
+    <Fact>
+    Public Sub BordoSenzaAmbienteSullaCornice()
+        Dim el As New ClsElFin2D With {.Ntot = 3, .Mtot = 3}
+        el.Ridim()
+        For k = 1 To 3
+            el.deltaX(k) = 0.1 : el.deltaY(k) = 0.1
+            For c = 1 To 3
+                el.lambda(k, c) = 1
+            Next
+        Next
+        el.lambda(1, 2) = -1 : el.lambda(2, 1) = -5 : el.lambda(2, 3) = -5 : el.lambda(3, 2) = -5
+        el.hv(0) = 8 : el.ho(0) = 8
+        Assert.Equal(0, el.Calcola({20.0, 0, 0, 0}, 0))
+        For n = 1 To el.Nmat
+            Assert.Equal(20.0, el.temp(n), 6)
+        Next
+    End Sub
+
     ' Undo then Redo in FrmDefPonte brings back the edit.
     <Fact>
     Public Sub AnnullaRipristina()
