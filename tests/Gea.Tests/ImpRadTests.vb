@@ -55,6 +55,10 @@ Public Class ImpRadTests
         Dim serie = CType(arch.Controls.Find("ChrCurve", True)(0), DataVisualization.Charting.Chart).Series
         Assert.Equal({3, 2, 1, 1}, serie.Select(Function(s) s.Points.Count).ToArray())
         Assert.Equal(5.0, Griglia(arch, "GrdCurve").Rows(0).Cells(4).Value, 9)
+        ' Coming back to the form reads the list again: the system being edited keeps the edit.
+        arch.Controls.Find("TxtDescr", True)(0).Text = "Rinominato"
+        arch.Carica()
+        Assert.Equal("Rinominato", CType(GetType(FrmArchImp).GetField("impianto", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(arch), ClsImpRad).Descr)
         arch.Dispose()
 
         letto.CurveH(0).Punti.RemoveAt(1)
