@@ -15,6 +15,14 @@ Public Class BaseClimaTests
         c.Sigla = "RM" : c.IDcomune = 3
         Assert.Equal({1415.0, 0}, {c.GG, c.Tprog})
         Assert.Equal("D", c.Zc) ' 1401..2100 GG (D.P.R. 412/93)
+        c.Alt = c.AltCom - 8 ' 1415 - 1.82·8 = 1400.44 GG, above 1400: still D
+        Assert.Equal("D", c.Zc)
+        ' UNI 10349:1994 keeps Roma's horizontal diffuse (row 6, January 2.9 MJ) apart from the vertical planes.
+        c.IndNorma = 0
+        Assert.Equal(2.9 / 3.6, c.IrrDiff(1), 9)
+        ' The province alone, with no comune after it, gives the annual mean of its months.
+        Dim p As New ClsClima With {.Sigla = "RM"}
+        Assert.Equal(Enumerable.Range(1, 12).Average(Function(m) p.Te(m)), p.Tme, 9)
     End Sub
 
     ' The hourly year is read by hour of the year, 1 to 8760: the first row is 1 January, hour 1 (Roma
