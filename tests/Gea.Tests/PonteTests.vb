@@ -61,6 +61,10 @@ Public Class PonteTests
         Next
         Assert.True(c.Punti(1).Q > c.Punti(0).Q)
         Assert.True(c.Punti(1).TsupMax > c.Punti(0).TsupMax)
+        ' FrmRis: the flux map on its automatic range (both limits 0) is scaled to the largest flux.
+        Dim gr As New clsGrafRD(p)
+        gr.DisegnaRis(300, 200, 1, 0, 0, 0)
+        Assert.True(gr.ValMax > 0)
 
         Dim f As New FrmIter With {.ponte = p}
         f.Show()
