@@ -48,5 +48,16 @@ Public Class BaseClimaTests
         Assert.Equal(1, cs.IndMese80)
         Assert.Equal(0.83244, cs.ResMin80, 5)
         Assert.True(1 - 0.25 * BaseParetiTests.Parete(1).U > cs.FrsiMax80)
+        ' On the ground (Up 1, lambda 3.5) under an unheated space whose btr 0.5 is not its type's: a copy and the
+        ' saved and reopened record keep the same Te.
+        cs.BsupI = 1 : cs.TipoAmbNrisc = 1 : cs.Btr = 0.5 : cs.BsupE = 2 : cs.controTerra.TipoTerr = 3 : cs.Up = 1
+        Assert.Equal(cs.Te(1), cs.Clone.Te(1), 9)
+        Dim cn As New OleDb.OleDbConnection(ZenvozoIO.StringaConn(ZenvozoIO.TipoConn.OleDb, Path.GetTempFileName))
+        cn.Open()
+        cs.Salva(cn, 1)
+        Dim aperto As New ClsCondSup(New ClsClima With {.Sigla = "MI", .IDcomune = 1}) With {.Up = 1} ' Up is not saved
+        aperto.Apri(cn, 1)
+        cn.Close()
+        Assert.Equal(cs.Te(1), aperto.Te(1), 9)
     End Sub
 End Class
