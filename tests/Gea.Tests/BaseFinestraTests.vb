@@ -70,5 +70,16 @@ Public Class BaseFinestraTests
             Assert.Equal(2.00889, g.U, 5)
             Assert.Equal(1.8, g.trasp.U)
         End Using
+        ' A shutter and a gas cavity saved into an archive still without their tables.
+        f.oscur.TipoTapp = 1 : f.oscur.Perm = 2
+        f.trasp.IntGas(1).IDgas = 2 : f.trasp.IntGas(1).Spess = 0.016
+        Using cn As New SQLiteConnection("Data Source=:memory:")
+            cn.Open()
+            f.oscur.Salva(cn, 1)
+            f.trasp.IntGas(1).Salva(cn, 1, 1)
+            Dim o As New ClsOscur, gas As New ClsIntercGas
+            o.Apri(cn, 1) : gas.Apri(cn, 1, 1)
+            Assert.Equal({0.12, 0.016}, {o.DeltaR, gas.Spess})
+        End Using
     End Sub
 End Class
