@@ -28,6 +28,15 @@ Public Class BaseParetiTests
         p.CalcTot()
         p.CalcF()
         Assert.Equal({0.10239, 75.808}, {Math.Round(p.Yie, 5), Math.Round(p.ChiInt, 3)})
+        ' A weakly ventilated cavity (openings 1000 mm2) between two 12 cm bricks counts once in the summer
+        ' total, with its ventilated resistance: RseEst 0.074 + RsiEst 0.125 + 2·0.12/0.8 + cavity.
+        Dim v As New ClsPareteTermica With {.Orient = 1}
+        Dim cav As New ClsMateriale With {.cat = "INA", .descr = "Intercapedine", .Spess = 0.05, .areaVent = 1000, .Vent = 1}
+        v.materiali.Add(New ClsMateriale With {.cat = "MUR", .Spess = 0.12, .Lambda = 0.8})
+        v.materiali.Add(cav)
+        v.materiali.Add(New ClsMateriale With {.cat = "MUR", .Spess = 0.12, .Lambda = 0.8})
+        v.CalcTot()
+        Assert.Equal(1 / (0.074 + 0.125 + 0.3 + cav.resDebVentEst), v.Uest, 9)
     End Sub
 
     ' The report section: drawing, layer table, and the totals table ending with U.
@@ -66,6 +75,24 @@ Public Class BaseParetiTests
         ZenvozoRif.DefUlim(c.Zc, c.Regione, 0)
         Assert.Equal(0.0936, pl.AsolRif(2, 1), 9)
         Assert.Equal({0.28, 1.8}, {ZenvozoRif.Ulim(1, 1), ZenvozoRif.Ulim(0, 3)}) ' Lombardia: windows 1.8
+        ' A copy keeps the stored U and leaves the source's; a wall made from a ground element keeps its area.
+        pl.U = 0.3
+        Assert.Equal({0.3, 0.3}, {pl.Clone().U, pl.U})
+        Assert.Equal(20.0, New ClsPareteLeto(c, New ClsElemTerra With {.Area = 20, .U = 0.4}).Clone().Area)
+    End Sub
+
+    ' An older table without the codice column: saving one wall's outer surface adds the column and keeps the
+    ' text of the other rows.
+    <Fact>
+    Public Sub SuperficieEsternaInTabellaVecchia()
+        Using cn As New SQLite.SQLiteConnection("Data Source=:memory:")
+            cn.Open()
+            Call New SQLite.SQLiteCommand("CREATE TABLE pannelli (ID, IDpar, azienda, nome, indCol, alpha, bIrr, eps, R, G, B);" &
+                "INSERT INTO pannelli VALUES (1,0,'ACME','Intonaco',0,0.6,1,0.9,0,0,0),(2,0,NULL,NULL,0,0.6,1,0.9,0,0,0)", cn).ExecuteNonQuery()
+            Dim s As New ClsSupEsterna With {.azienda = "UTE", .nome = "Pittura", .codice = "P1"}
+            s.Salva(cn, "pannelli", 2, 0, 1)
+            Assert.Equal("ACME Intonaco", New SQLite.SQLiteCommand("SELECT azienda || ' ' || nome FROM pannelli WHERE ID=1", cn).ExecuteScalar())
+        End Using
     End Sub
 
     ' EN ISO 13370, slab on ground, lambda 2 (sand): B' = 2·100/40 = 5, dt = 0.3 + 2/0.5 = 4.3 < B' ->
