@@ -81,5 +81,21 @@ Public Class BaseFinestraTests
             o.Apri(cn, 1) : gas.Apri(cn, 1, 1)
             Assert.Equal({0.12, 0.016}, {o.DeltaR, gas.Spess})
         End Using
+        ' An archive without the frame and glazing tables (made on saving), then one whose glazing table has no g
+        ' (added on saving); a glazing row without g opens.
+        For Each ddl In {"SELECT 1", "CREATE TABLE finTrasp (ID, nrVetri, incl, Ag, Ug, descr, bCalcU, bCalcG)"}
+            Using cn As New SQLiteConnection("Data Source=:memory:")
+                cn.Open()
+                Call New SQLiteCommand(ddl, cn).ExecuteNonQuery()
+                Dim t As New ClsTelaio, v As New ClsTrasp
+                Using r = New SQLiteCommand("SELECT 2 AS nrVetri, 90 AS incl, 1.3 AS Ag, 1.8 AS Ug", cn).ExecuteReader()
+                    r.Read()
+                    v.Apri(r)
+                End Using
+                f.telaio.Salva(cn, 1) : f.trasp.Salva(cn, 1)
+                t.Apri(cn, 1) : v.Apri(cn, 1)
+                Assert.Equal({2.0, 1.8, f.trasp.Ggln}, {t.U, v.U, v.Ggln})
+            End Using
+        Next
     End Sub
 End Class
