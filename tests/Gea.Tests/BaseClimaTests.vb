@@ -33,6 +33,7 @@ Public Class BaseClimaTests
         Dim c As New ClsClimaOra With {.Sigla = "RM"}
         Assert.Equal(5.5, c.TeOra(1))
         Assert.Equal(7.0, c.TeOra(8760))
+        Assert.Equal(New DateTime(2016, 1, 1), ZenvozoUtil.OraToData(8760)) ' the end of hour 8760
     End Sub
 
     ' EN ISO 13788, class 3 (Milano, January): Pi = 620 + 100 + 710·(20 - 2.5)/20 = 1341.25 Pa; at most 80 %

@@ -23,6 +23,7 @@ Public Class BaseParetiTests
         Assert.Equal(75.808, p.ChiInt, 3)
         Assert.Equal(10.165, p.ChiEst, 3)
         Assert.True(p.Yie < p.U)
+        Assert.Equal(3 * Math.PI / 4, New ClsCompl(-1, 1).Logar().Im, 12) ' second quadrant
         ' A layer without data passes the product unchanged, as it leaves U.
         p.materiali.Insert(1, New ClsMateriale With {.cat = "VAR", .descr = "Vuoto"})
         p.CalcTot()
@@ -75,6 +76,7 @@ Public Class BaseParetiTests
         ZenvozoRif.DefUlim(c.Zc, c.Regione, 0)
         Assert.Equal(0.0936, pl.AsolRif(2, 1), 9)
         Assert.Equal({0.28, 1.8}, {ZenvozoRif.Ulim(1, 1), ZenvozoRif.Ulim(0, 3)}) ' Lombardia: windows 1.8
+        Assert.Equal({0.55, 0.5}, {ZenvozoRif.H1Tlim(0, c.Zc, 0.4), ZenvozoRif.H1Tlim(0, c.Zc, 0.7)}) ' as RigaSV's rows
         ' A copy keeps the stored U and leaves the source's; a wall made from a ground element keeps its area.
         pl.U = 0.3
         Assert.Equal({0.3, 0.3}, {pl.Clone().U, pl.U})
@@ -116,6 +118,8 @@ Public Class BaseParetiTests
         Dim cd As New ClsCarDina With {.LambdaD = 0.8, .Tipo = 6, .Tprog = 20, .UrProg = 0.8}
         Assert.Equal(0.001, cd.Ft)
         Assert.Equal(0.84965, cd.LambdaP, 5)
+        ' Liquid diffusivity at saturation, 3.8·(A/wf)²: mass content wf = 0.25·2000 kg/m3 -> 1.52e-7 m2/s.
+        Assert.Equal(1, New ClsCarDina().Dw(1, 2000) / 0.000000152, 9)
     End Sub
 
     ' Measured curves (Bdina 2): W(UR) 0 to 0.2 kg/kg, lambda(w) 0.5 to 0.9, lambda(T) +0.002/K from 10 C. At the
