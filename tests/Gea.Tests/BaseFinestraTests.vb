@@ -70,16 +70,18 @@ Public Class BaseFinestraTests
             Assert.Equal(2.00889, g.U, 5)
             Assert.Equal(1.8, g.trasp.U)
         End Using
-        ' A shutter and a gas cavity saved into an archive still without their tables.
+        ' A shutter, a gas cavity and the glazing joint saved into an archive still without their tables.
         f.oscur.TipoTapp = 1 : f.oscur.Perm = 2
         f.trasp.IntGas(1).IDgas = 2 : f.trasp.IntGas(1).Spess = 0.016
+        f.giuntoTrasp.bMiglio = 1
         Using cn As New SQLiteConnection("Data Source=:memory:")
             cn.Open()
             f.oscur.Salva(cn, 1)
             f.trasp.IntGas(1).Salva(cn, 1, 1)
-            Dim o As New ClsOscur, gas As New ClsIntercGas
-            o.Apri(cn, 1) : gas.Apri(cn, 1, 1)
-            Assert.Equal({0.12, 0.016}, {o.DeltaR, gas.Spess})
+            f.giuntoTrasp.Salva(cn, 1, 1)
+            Dim o As New ClsOscur, gas As New ClsIntercGas, gt As New ClsGiunto
+            o.Apri(cn, 1) : gas.Apri(cn, 1, 1) : gt.Apri(cn, 1, 1)
+            Assert.Equal({0.12, 0.016, 0.06, 1}, {o.DeltaR, gas.Spess, gt.psi, gt.bMiglio})
         End Using
         ' An archive without the frame and glazing tables (made on saving), then one whose glazing table has no g
         ' (added on saving); a glazing row without g opens.

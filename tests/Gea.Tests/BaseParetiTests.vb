@@ -122,6 +122,29 @@ Public Class BaseParetiTests
         Assert.Equal(1, New ClsCarDina().Dw(1, 2000) / 0.000000152, 9)
     End Sub
 
+    ' A weakly ventilated air gap 1.5 cm wide, the user's own, saved under the Italian culture into a new
+    ' archive and reopened: same resistance (the width narrows the radiative term) and flag; its copy keeps the
+    ' ventilation resistance in its matrix.
+    <Fact>
+    Public Sub IntercapedineSalvataRiapertaECopiata()
+        Dim m As New ClsMateriale With {.cat = "INA", .descr = "Intercapedine", .Spess = 0.05, .Rho = 1.2, .C = 1000, .Mu = 1,
+            .B = 1.5, .resDebVent = 0.2, .Vent = 1, .bUte = 1}
+        Dim cultura = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("it-IT")
+        Try
+            Using cn As New SQLite.SQLiteConnection("Data Source=:memory:")
+                cn.Open()
+                m.Salva(cn, "paretiMat", 1, 1, 1)
+                Dim r As New ClsMateriale With {.cat = "INA"}
+                r.Apri(cn, "paretiMat", 1, 1, 1)
+                Assert.Equal({m.Res, 1}, {r.Res, r.bUte})
+            End Using
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = cultura
+        End Try
+        Assert.Equal(-0.2, m.Clone.Matr.Z12.Re)
+    End Sub
+
     ' Measured curves (Bdina 2): W(UR) 0 to 0.2 kg/kg, lambda(w) 0.5 to 0.9, lambda(T) +0.002/K from 10 C. At the
     ' design point 20 C, 50 %: w 0.1, lambda 0.7 + 0.02 = 0.72, kept through saving and reopening, in a SQLite
     ' file and in an Access (OleDb) file (late-bound calls pick the overload of each connection).
