@@ -31,7 +31,8 @@ Public Class FrmApriImp
         Try
             rd = cmd.ExecuteReader
         Catch ex As Exception
-            ' If the query fails, the grid stays empty and no message is shown.
+            ' If the query fails, the grid stays empty and the message is shown.
+            MessageBox.Show(ex.Message)
             Exit Sub
         End Try
 
@@ -91,6 +92,8 @@ Public Class FrmApriImp
                     Catch ex As Exception
                         MessageBox.Show(ex.Message)
                     End Try
+                    CaricaImp()
+                    IDimp = 0
                 End If
             Case 5 'Select
                 Me.Close()

@@ -290,6 +290,8 @@ Public Class clsGrafRD
         End With
         Dim p As New Pen(Color.Black, 3)
         g.DrawRectangle(p, linSx, linUp, linDx - linSx, linDwn - linUp)
+        p.Dispose()
+        g.Dispose()
 
     End Sub
 
@@ -648,8 +650,8 @@ Public Class clsGrafRD
             g.DrawString(Temp.ToString("0.0°C"), f, Brushes.Black, 0, y0 + spT * sx - 4)
         Next
         If mxMax > 0 Then
-            g.DrawLine(Pens.Blue, x0 * xS, y0, x0 * xS, dimY - BordoDwn)
-            g.DrawString("0", f, Brushes.Black, x0 * xS - 5, dimY - 25)
+            g.DrawLine(Pens.Blue, x0, y0, x0, dimY - BordoDwn)
+            g.DrawString("0", f, Brushes.Black, x0 - 5, dimY - 25)
         End If
 
         Dim PennaTnAmbA As New Pen(Color.Blue, 2)
@@ -837,14 +839,14 @@ Public Class clsGrafRD
     ''' </summary>
     Public Sub DisegnaRis(dimX As Integer, dimY As Integer, tipo As Byte, bGr As Byte, VMax As Double, VMin As Double)
 
+        Dim g As Graphics = ImpostaGraf(dimX, dimY)
+
         If VMax = 0 And VMin = 0 Then
             CalcMinMax(tipo)
         Else
             mValMax = VMax
             mValMin = VMin
         End If
-
-        Dim g As Graphics = ImpostaGraf(dimX, dimY)
         Dim f(1) As Double, tau, tempSat, urel, v As Double
         Dim x, y As Single, ff(2) As Double
         Dim i, k As Integer
@@ -903,7 +905,11 @@ Public Class clsGrafRD
             Call DisegnaPonteMat(dimX, dimY, 0, g)
         End If
 
-        If tipo = 1 Then Call DisegnaLineeFlusso(g)
+        If tipo = 1 Then
+            Call DisegnaLineeFlusso(g)
+            g.Flush()
+            g.Dispose()
+        End If
 
         If tipo = 2 Then Call DisegnaPonteMat(dimX, dimY, 0, g)
     End Sub
@@ -1025,8 +1031,9 @@ Public Class clsGrafRD
     ''' Paints a spess x spess square whose top-left corner is one pixel up and left of (x, y).
     ''' </summary>
     Private Sub DisegnaPunto(g As Graphics, x As Single, y As Single, spess As Integer, c As Color)
-        Dim b As New SolidBrush(c)
-        g.FillRectangle(b, x - 1, y - 1, spess, spess)
+        Using b As New SolidBrush(c)
+            g.FillRectangle(b, x - 1, y - 1, spess, spess)
+        End Using
     End Sub
 
     ''' <summary>
@@ -1224,6 +1231,7 @@ Public Class clsGrafRD
                 x2 = x1 + mPonte.ParInf.materiali(i).Spess * mScala
                 Dim br As New SolidBrush(mPonte.ParInf.materiali(i).Colore)
                 DisegnaMat(g, bCol, br, x1, x2, y1, y2)
+                br.Dispose()
                 x1 = x2
             Next
         End If
@@ -1235,6 +1243,7 @@ Public Class clsGrafRD
             If mPonte.SolSx.Lungh > 0 Then
                 Dim br As New SolidBrush(mPonte.SolSx.materiali(j).Colore)
                 DisegnaMat(g, bCol, br, x1, x2, y1, y2)
+                br.Dispose()
             End If
 
             x1 = x2
@@ -1249,10 +1258,12 @@ Public Class clsGrafRD
 
 
                     DisegnaMat(g, bCol, br, x1, x2, y1, y2)
+                    br.Dispose()
 
                 Else
                     Dim br As New SolidBrush(mPonte.nodo.mat(j)(i).Colore)
                     DisegnaMat(g, bCol, br, x1, x2, y1, y2)
+                    br.Dispose()
                 End If
 
                 x1 = x2
@@ -1261,6 +1272,7 @@ Public Class clsGrafRD
                 x2 = x0 + wPix
                 Dim br As New SolidBrush(mPonte.SolDx.materiali(j).Colore)
                 DisegnaMat(g, bCol, br, x1, x2, y1, y2)
+                br.Dispose()
             End If
             y2 = y1
         Next
@@ -1272,6 +1284,7 @@ Public Class clsGrafRD
                 x2 = x1 + mPonte.ParSup.materiali(i).Spess * mScala
                 Dim br As New SolidBrush(mPonte.ParSup.materiali(i).Colore)
                 DisegnaMat(g, bCol, br, x1, x2, y1, y2)
+                br.Dispose()
                 x1 = x2
             Next
         End If

@@ -57,8 +57,8 @@ Public Class ClsPareteTermica
             .Area = Me.mArea
 
             If Me.materiali.Any Then
-                Me.CalcU()
-                Me.CalcF()
+                .CalcU()
+                .CalcF()
             End If
             ' The Rse and Rsi setters each run CalcU on the clone. Bint is assigned afterwards,
             ' and its CalcRs derives Rsi and Rse from Orient and Bint again. U is copied last and
@@ -352,7 +352,7 @@ Public Class ClsPareteTermica
                             ' m.Res was already added above, so adding the difference swaps it for
                             ' the weakly ventilated value in the winter total.
                             mRes += m.resDebVent - m.Res
-                            mResEst += m.resDebVentEst - m.ResEst
+                            mResEst += m.resDebVentEst
                         End If
                     Case 2 ' molto ventilate resistenza liminare
                         ' A strongly ventilated gap discards everything outside it. The totals

@@ -61,6 +61,10 @@ Public Class PonteTests
         Next
         Assert.True(c.Punti(1).Q > c.Punti(0).Q)
         Assert.True(c.Punti(1).TsupMax > c.Punti(0).TsupMax)
+        ' FrmRis: the flux map on its automatic range (both limits 0) is scaled to the largest flux.
+        Dim gr As New clsGrafRD(p)
+        gr.DisegnaRis(300, 200, 1, 0, 0, 0)
+        Assert.True(gr.ValMax > 0)
 
         Dim f As New FrmIter With {.ponte = p}
         f.Show()
@@ -119,6 +123,26 @@ Public Class PonteTests
         Dim letto As New ClsImpRad
         letto.Apri(ZenvozoIO.connUte, CInt(New SQLiteCommand("SELECT MAX(ID) FROM impRad", ZenvozoIO.connUte).ExecuteScalar()))
         Assert.Equal(q, flusso(letto.Clone), 6)
+    End Sub
+
+    ' Cells of no environment (-5) beside the solid on the left, right and bottom edges of the grid:
+    ' the section solves, and with one environment at 20 °C every node is at 20 °C.
+    <Fact>
+    Public Sub BordoSenzaAmbienteSullaCornice()
+        Dim el As New ClsElFin2D With {.Ntot = 3, .Mtot = 3}
+        el.Ridim()
+        For k = 1 To 3
+            el.deltaX(k) = 0.1 : el.deltaY(k) = 0.1
+            For c = 1 To 3
+                el.lambda(k, c) = 1
+            Next
+        Next
+        el.lambda(1, 2) = -1 : el.lambda(2, 1) = -5 : el.lambda(2, 3) = -5 : el.lambda(3, 2) = -5
+        el.hv(0) = 8 : el.ho(0) = 8
+        Assert.Equal(0, el.Calcola({20.0, 0, 0, 0}, 0))
+        For n = 1 To el.Nmat
+            Assert.Equal(20.0, el.temp(n), 6)
+        Next
     End Sub
 
     ' Undo then Redo in FrmDefPonte brings back the edit.
