@@ -15,7 +15,7 @@ Partial Public Class FrmDefPonte
     Private ponte As ClsPonteRD
 
     ''' <summary>
-    ''' Current version for undo and redo, capped by IDversMax (FrmDefPonte.2.vb); it starts at 0
+    ''' Current version for undo and redo, capped by IDversMax (FrmDefPonte.Materiali.vb); it starts at 0
     ''' until assigned.
     ''' </summary>
     Private IDvers As Integer
