@@ -618,17 +618,17 @@ Public Class FrmLocali
         ws = wb.Worksheets(2)
         i = 2
         While i > 0
-            Dim descr As String
             Dim gruppo As String
+            Dim descr As String
 
 
             Try
                 ' Sheet 2 holds one room per row from row 2: A is the manifold name, B the room
                 ' description, C the area, D the load and E the indoor temperature. A blank cell
                 ' in A or B ends the import, not just a blank B.
-                descr = ws.Range("A" & i).Value.ToString
-                gruppo = ws.Range("B" & i).Value.ToString
-                If gruppo = "" Then Exit While
+                gruppo = ws.Range("A" & i).Value.ToString
+                descr = ws.Range("B" & i).Value.ToString
+                If descr = "" Then Exit While
             Catch ex As Exception
                 Exit While
             End Try
@@ -636,7 +636,7 @@ Public Class FrmLocali
                 Dim Locale As ClsLocale = New ClsLocale
                 ' The room description comes from column B; column A is used only to find the
                 ' manifold.
-                Locale.Descr = gruppo
+                Locale.Descr = descr
                 ' Commas become dots before Val, so "12,5" reads as 12.5. Text that is not numeric
                 ' gives 0.
                 Locale.Area = Val(VirgPunto(ws.Range("C" & i).Value.ToString))
@@ -645,13 +645,13 @@ Public Class FrmLocali
                 Prog.Locali.Add(Locale)
 
 
-                If descr <> "" Then
+                If gruppo <> "" Then
                     'Associa al collettore
                     For j As Integer = 1 To Prog.Collettori.Count
                         ' Links the room to the first manifold with that exact name, by 1-based
                         ' position. Imported manifolds are appended after any existing ones, so an
                         ' older manifold with the same name wins.
-                        If Prog.Collettori(j - 1).Descr = descr Then
+                        If Prog.Collettori(j - 1).Descr = gruppo Then
                             Locale.IDcoll = j
                             Exit For
                         End If
