@@ -149,10 +149,10 @@ Public Class FrmMainGea
 
     Private Sub SalvaToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles SalvaToolStripMenuItem.Click
         If sFile = "" Then
-            Dim SalvaToolStripMenuItem As New SaveFileDialog()
-            SalvaToolStripMenuItem.Filter = "File GEA (*.gea)|*.gea"
-            SalvaToolStripMenuItem.ShowDialog(Me)
-            sFile = SalvaToolStripMenuItem.FileName
+            Dim SalvaFile As New SaveFileDialog()
+            SalvaFile.Filter = "File GEA (*.gea)|*.gea"
+            SalvaFile.ShowDialog(Me)
+            sFile = SalvaFile.FileName
             ' ShowDialog's result is not checked; a cancelled dialog leaves FileName empty.
             If sFile = "" Then Exit Sub
         End If
@@ -161,11 +161,11 @@ Public Class FrmMainGea
     End Sub
 
     Private Sub SalvaConNomeToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles SalvaConNomeToolStripMenuItem.Click
-        Dim SalvaToolStripMenuItem As New SaveFileDialog()
-        SalvaToolStripMenuItem.Filter = "File GEA (*.gea)|*.gea"
-        SalvaToolStripMenuItem.ShowDialog(Me)
+        Dim SalvaFile As New SaveFileDialog()
+        SalvaFile.Filter = "File GEA (*.gea)|*.gea"
+        SalvaFile.ShowDialog(Me)
         ' After a cancel sFile is empty, so the next Salva opens the dialog again.
-        sFile = SalvaToolStripMenuItem.FileName
+        sFile = SalvaFile.FileName
         If sFile <> "" Then
             SalvaProg(0)
         End If
