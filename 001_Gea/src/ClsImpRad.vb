@@ -371,14 +371,14 @@ Public Class ClsImpRad
         If Ponte.cli.Bint(0) = 2 Then
             mThetaIh = Ponte.cli.Temper(0)
             mThetaUh = Ponte.cli.Temper(1)
-            mR0 = CType(Ponte.SolDx, ClsPareteTermica).Rsi
-            mRu = CType(Ponte.SolDx, ClsPareteTermica).Rse
+            mR0 = Ponte.SolDx.Rsi
+            mRu = Ponte.SolDx.Rse
             somSpessInterna = Ponte.SolDx.materiali(Ponte.nodo.M - 1).Spess / Ponte.nodo.mat(Ponte.nodo.M - 1)(0).Lambda
         Else
             mThetaIh = Ponte.cli.Temper(1)
             mThetaUh = Ponte.cli.Temper(0)
-            mR0 = CType(Ponte.SolDx, ClsPareteTermica).Rse
-            mRu = CType(Ponte.SolDx, ClsPareteTermica).Rsi
+            mR0 = Ponte.SolDx.Rse
+            mRu = Ponte.SolDx.Rsi
             somSpessInterna = Ponte.SolDx.materiali(0).Spess / Ponte.nodo.mat(0)(0).Lambda
         End If
         Dim m As Integer = 0
