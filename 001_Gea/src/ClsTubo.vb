@@ -414,8 +414,7 @@ Public Class ClsTubo
 
     Public ReadOnly Property Lq() As Double
         Get
-            Dim res = 3.141592653589793 * mDi / 4
-            Return res
+            Return Math.PI * mDi / 4
         End Get
     End Property
 
