@@ -30,16 +30,12 @@ Module ModGea
     ''' 1 hPa is 100 Pa and 1 mm of water column is about 9.81 Pa, so 1 hPa gives about 10.19 mm.
     ''' </summary>
     Public Function HPaToMmca(P As Double) As Double
-        Dim mmca As Double
-        mmca = 100 * P / 9.81
-        Return mmca
+        Return 100 * P / ZenvozoCostanti.g
     End Function
     ''' <summary>
     ''' Same conversion from pascals: 98.1 Pa gives 10 mm.
     ''' </summary>
     Public Function PaToMmca(P As Double) As Double
-        Dim mmca As Double
-        mmca = P / 9.81
-        Return mmca
+        Return P / ZenvozoCostanti.g
     End Function
 End Module
