@@ -65,16 +65,14 @@ Public Class ClsNodo
     End Sub
     Public Property M() As Integer
         Get
-            Dim righe As Integer
-            righe = mat.Count
-            Return righe
+            Return mat.Count
         End Get
         Set(ByVal Value As Integer)
-            Dim O As Integer
-            O = mat.Count
+            Dim vecchio As Integer
+            vecchio = mat.Count
             Dim Nuovo As Integer = Value
-            If Nuovo > O Then
-                For ii = O To Nuovo - 1
+            If Nuovo > vecchio Then
+                For ii = vecchio To Nuovo - 1
                     mat.Add(New List(Of ClsMateriale))
                     For jj = 0 To mat(0).Count - 1
                         mat(ii).Add(New ClsMateriale)
@@ -82,7 +80,7 @@ Public Class ClsNodo
                 Next
             Else
                 ' Shrinking drops rows from the end. An equal value changes nothing.
-                For ii = O - 1 To Nuovo Step -1
+                For ii = vecchio - 1 To Nuovo Step -1
                     mat.RemoveAt(ii)
                 Next
             End If
@@ -90,9 +88,7 @@ Public Class ClsNodo
     End Property
     Public Property N() As Integer
         Get
-            Dim colonne As Integer
-            colonne = mat(0).Count
-            Return colonne
+            Return mat(0).Count
         End Get
         Set(ByVal Value As Integer)
             Dim vecchio As Integer
