@@ -79,7 +79,7 @@ Public Class ClsProgGea
 
    End Sub
    Public Sub Apri(ByRef cnn As OleDbConnection)
-      Dim IDimp As Integer
+      Dim ID As Integer
       Dim cmd As New OleDbCommand("SELECT * FROM prog", cnn)
       Dim rId As OleDbDataReader = cmd.ExecuteReader
       Dim cl As ClsImpRad
@@ -101,9 +101,9 @@ Public Class ClsProgGea
          cmd.CommandText = "SELECT * FROM impRad ORDER BY ID"
          rId = cmd.ExecuteReader
          While rId.Read
-            IDimp = rId("ID")
+            ID = rId("ID")
             cl = New ClsImpRad
-            cl.Apri(cnn, IDimp)
+            cl.Apri(cnn, ID)
             Impianti.Add(cl)
          End While
          rId.Close()
@@ -112,9 +112,9 @@ Public Class ClsProgGea
             cmd.CommandText = "SELECT * FROM impianti ORDER BY ID"
             rId = cmd.ExecuteReader
             While rId.Read
-               IDimp = rId("ID")
+               ID = rId("ID")
                cl = New ClsImpRad
-               cl.Apri(cnn, IDimp)
+               cl.Apri(cnn, ID)
                Impianti.Add(cl)
             End While
             rId.Close()
@@ -145,7 +145,7 @@ Public Class ClsProgGea
             rId = cmd.ExecuteReader
             While rId.Read
                Dim cv As New ClsCurva
-               cv.Apri(cnn, rId("ID"), IDimp)
+               cv.Apri(cnn, rId("ID"), ID)
                cl.CurveH.Add(cv)
             End While
             rId.Close()
@@ -165,9 +165,9 @@ Public Class ClsProgGea
       Try
          rId = cmd.ExecuteReader
          While rId.Read
-            IDimp = rId("ID")
+            ID = rId("ID")
             Dim gr As New ClsGruppo
-            gr.Apri(cnn, IDimp)
+            gr.Apri(cnn, ID)
             Collettori.Add(gr)
          End While
          rId.Close()
@@ -202,10 +202,10 @@ Public Class ClsProgGea
       End Try
       While rId.Read
          ' progetto 1.5 tra Tubi di progetto e tubi Circuito
-         IDimp = rId("ID")
+         ID = rId("ID")
          Dim tr As New ClsTubo
          tr.Apri(rId)
-         If isTubi Then tr.IDtuboProg = IDimp
+         If isTubi Then tr.IDtuboProg = ID
          Tratti.Add(tr)
       End While
       rId.Close()
@@ -217,7 +217,7 @@ Public Class ClsProgGea
       End Try
       ' progetto 1.5 stessa tabella per Tubi di progetto e tubi Circuito
       While rId.Read
-         IDimp = rId("ID")
+         ID = rId("ID")
          Dim tb As New ClsTubo
          tb.Apri(rId)
          Tubi.Add(tb)
@@ -232,10 +232,10 @@ Public Class ClsProgGea
          Exit Sub
       End Try
       While rId.Read
-         IDimp = rId("ID")
+         ID = rId("ID")
          Dim pl As New ClsPerditeLoc
          pl.Apri(rId)
-         Tratti(IDimp - 1).PerditeLoc.Add(pl)
+         Tratti(ID - 1).PerditeLoc.Add(pl)
       End While
       rId.Close()
       ' Any early Exit Sub above skips this, and the loaded values stay uncalculated.
