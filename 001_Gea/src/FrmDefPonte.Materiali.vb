@@ -543,7 +543,7 @@ Partial Public Class FrmDefPonte
     ''' undo buttons, the selection graphics and the zoom. Also on VisibleChanged: Mono activates an
     ''' MDI child only on its first show, not when it is shown again.
     ''' </summary>
-    Private Sub FrmDepPonte_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Activated, Me.VisibleChanged
+    Private Sub FrmDefPonte_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Activated, Me.VisibleChanged
         Carica()
     End Sub
 
