@@ -15,7 +15,7 @@ Public Class FrmLocali
     End Sub
 
     ' Also on VisibleChanged: Mono activates an MDI child only on its first show, not when it is shown again.
-    Private Sub FrmRadSoft_Activated(sender As Object, e As EventArgs) Handles MyBase.Activated, MyBase.VisibleChanged
+    Private Sub FrmLocali_Activated(sender As Object, e As EventArgs) Handles MyBase.Activated, MyBase.VisibleChanged
         ''Inizializza gli items di CboImp e CboCurva
         CboImp.Items.Clear()
         CboCurva.Items.Clear()
