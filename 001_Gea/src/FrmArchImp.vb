@@ -135,7 +135,7 @@ Public Class FrmArchImp
     ''' Reloads the list every time the form gets focus or is shown again (Mono activates an MDI child
     ''' only on its first show), including on return from FrmDefPonte.
     ''' </summary>
-    Private Sub FrmImp_Activated(sender As Object, e As EventArgs) Handles Me.Activated, Me.VisibleChanged
+    Private Sub FrmArchImp_Activated(sender As Object, e As EventArgs) Handles Me.Activated, Me.VisibleChanged
         Carica()
     End Sub
 
@@ -408,7 +408,7 @@ Public Class FrmArchImp
     End Sub
 
 
-    Private Sub FrmImp_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub FrmArchImp_Load(sender As Object, e As EventArgs) Handles MyBase.Load
 
     End Sub
 
