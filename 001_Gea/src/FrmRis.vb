@@ -552,7 +552,7 @@ Public Class FrmRis
     ''' The checkbox value is not yet committed when CellContentClick fires. The cell still holds
     ''' the old state, so its negation is the new one. Row index -1 is the header row.
     ''' </summary>
-    Private Sub GrdTempSup_CellValueChanged(sender As Object, e As DataGridViewCellEventArgs) Handles GrdTempSup.CellContentClick
+    Private Sub GrdTempSup_CellContentClick(sender As Object, e As DataGridViewCellEventArgs) Handles GrdTempSup.CellContentClick
         If e.RowIndex >= 0 Then
             If e.ColumnIndex = 3 Then
                 bVisTsup(e.RowIndex) = Not CBool(GrdTempSup.Rows(e.RowIndex).Cells(3).Value)
