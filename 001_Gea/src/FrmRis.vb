@@ -163,7 +163,7 @@ Public Class FrmRis
 
     Private Sub ColLegenda(tipo As Byte)
         Dim w As DataGridView
-        Dim TMinVis80, TMinVis100, val As Double
+        Dim TMinVis100, TMinVis80, val As Double
 
         Select Case tipo
             Case 1
@@ -173,8 +173,8 @@ Public Class FrmRis
         End Select
         With grafica
             If tipo = 0 And Bgrigio = 1 Then
-                TMinVis100 = .ValMax - .ValMin
                 TMinVis80 = .ValMax - .ValMin
+                TMinVis100 = .ValMax - .ValMin
             End If
             ' The legend has 25 rows, from ValMax at row 0 down to ValMin at row 24 in 24 equal
             ' steps, so grdTemp and grdFlux must hold 25 rows. For ValMax 20 and ValMin -4 the
@@ -185,8 +185,8 @@ Public Class FrmRis
                     Case 0
 
                         If Bgrigio = 1 Then
-                            If TMinVis100 > Math.Abs(val - ponte.cli.TemperSupMin80) Then TMinVis100 = Math.Abs(val - ponte.cli.TemperSupMin80)
-                            If TMinVis80 > Math.Abs(val - ponte.cli.TemperSupMin100) Then TMinVis80 = Math.Abs(val - ponte.cli.TemperSupMin100)
+                            If TMinVis80 > Math.Abs(val - ponte.cli.TemperSupMin80) Then TMinVis80 = Math.Abs(val - ponte.cli.TemperSupMin80)
+                            If TMinVis100 > Math.Abs(val - ponte.cli.TemperSupMin100) Then TMinVis100 = Math.Abs(val - ponte.cli.TemperSupMin100)
                         End If
                         w.Rows(i).Cells(0).Style.BackColor = .ColPonte(val, .ValMax, .ValMin, 0, Bgrigio)
                         If Bgrigio = 1 Then
