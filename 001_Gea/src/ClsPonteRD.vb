@@ -1040,11 +1040,11 @@ Public Class ClsPonteRD
 
         ' Boundary values for the solve: environment slots 0–3 and cavity slots from 5 on. ScriviH
         ' has already filled film slots 0 and 1.
-        Dim hcav() As Double = ScriviHcav(0)
+        Dim te() As Double = ScriviHcav(0)
 
 
         'esegue le iterazioni del calcolo
-        Dim ris As Byte = elFin.Calcola(hcav, 0)
+        Dim ris As Byte = elFin.Calcola(te, 0)
 
         If ris = 1 Then
             Return ris
@@ -1055,7 +1055,7 @@ Public Class ClsPonteRD
         For i As Integer = 0 To 3
             If cli.Bint(i) >= 0 Then
                 CalcBordoIni(i)
-                elFin.CalcTempSup(i, cli.Bint(i) = 2, 0, hcav)
+                elFin.CalcTempSup(i, cli.Bint(i) = 2, 0, te)
             End If
         Next
 
