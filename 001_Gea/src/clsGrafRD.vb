@@ -847,7 +847,7 @@ Public Class clsGrafRD
             mValMax = VMax
             mValMin = VMin
         End If
-        Dim f(1) As Double, tau, tempSat, urel, v As Double
+        Dim f(1) As Double, tau, pSat, urel, v As Double
         Dim x, y As Single, ff(2) As Double
         Dim i, k As Integer
         For i = 1 To hPix - 1
@@ -869,11 +869,11 @@ Public Class clsGrafRD
                             Case 2
                                 Dim fq As Double
                                 fq = mPonte.TempXY(f(0), f(1)) : tau = mPonte.PressXY(f(0), f(1))
-                                tempSat = ZenvozoUtil.PressSat(fq, 0)
+                                pSat = ZenvozoUtil.PressSat(fq, 0)
                                 ' Relative humidity in percent, from vapour pressure over
                                 ' saturation pressure at the local temperature. Values of 100 or
                                 ' more are drawn grey.
-                                urel = 100 * tau / tempSat
+                                urel = 100 * tau / pSat
                                 If urel >= 100 Then
                                     DisegnaPunto(g, x, y, 1, Color.DarkGray)
                                 Else
@@ -922,7 +922,7 @@ Public Class clsGrafRD
     ''' </summary>
     Private Sub DisegnaVcost(ByRef g As Graphics, val As Double, bUr As Byte, col As Color)
         Dim x, y As Single, m, riga, colonna, k As Integer
-        Dim f(1), tau, tauP, tempSat, pv As Double
+        Dim f(1), tau, tauP, pSat, pv As Double
 
         For riga = 1 To hPix - 1
             colonna = 1
@@ -942,8 +942,8 @@ Public Class clsGrafRD
                     tauP = mPonte.TempXY(f(0), f(1))
                     If bUr = 1 Then
                         pv = mPonte.TempXY(f(0), f(1))
-                        tempSat = ZenvozoUtil.PressSat(tauP, 0)
-                        tauP = 100 * pv / tempSat
+                        pSat = ZenvozoUtil.PressSat(tauP, 0)
+                        tauP = 100 * pv / pSat
                     End If
 
                     For m = colonna To wPix - 1
@@ -953,8 +953,8 @@ Public Class clsGrafRD
                             tau = mPonte.TempXY(f(0), f(1))
                             If bUr = 1 Then
                                 pv = mPonte.TempXY(f(0), f(1))
-                                tempSat = ZenvozoUtil.PressSat(tau, 0)
-                                tau = 100 * pv / tempSat
+                                pSat = ZenvozoUtil.PressSat(tau, 0)
+                                tau = 100 * pv / pSat
                             End If
 
                             ' tau < 1000 keeps values of 1000 or more from counting as a rising
@@ -991,8 +991,8 @@ Public Class clsGrafRD
                 tauP = mPonte.TempXY(f(0), f(1))
                 If bUr = 1 Then
                     pv = mPonte.TempXY(f(0), f(1))
-                    tempSat = ZenvozoUtil.PressSat(tauP, 0)
-                    tauP = 100 * pv / tempSat
+                    pSat = ZenvozoUtil.PressSat(tauP, 0)
+                    tauP = 100 * pv / pSat
                 End If
 
                 Try
@@ -1003,8 +1003,8 @@ Public Class clsGrafRD
                             tau = mPonte.TempXY(f(0), f(1))
                             If bUr = 1 Then
                                 pv = mPonte.TempXY(f(0), f(1))
-                                tempSat = ZenvozoUtil.PressSat(tau, 0)
-                                tau = 100 * pv / tempSat
+                                pSat = ZenvozoUtil.PressSat(tau, 0)
+                                tau = 100 * pv / pSat
                             End If
 
                             If tau > tauP And tau < 1000 Then
