@@ -369,7 +369,7 @@ Public Class FrmRelazione
     Private Sub ScriviLocali(ByRef sec As Section)
         Dim i As Integer
         Dim frg As FormattedText, fnt As Font
-        Dim LocTot As Double, PhiTot As Double
+        Dim AreaTot As Double, PhiTot As Double
         Dim rg As Row, par As Paragraph
 
         sec.PageSetup.Orientation = Orientation.Landscape
@@ -475,14 +475,14 @@ Public Class FrmRelazione
             rg = tbl.AddRow()
             rg.VerticalAlignment = VerticalAlignment.Center
             ScriviLocale(rg, i)
-            LocTot += Prog.Locali(i).Area
+            AreaTot += Prog.Locali(i).Area
             PhiTot += Prog.Locali(i).PhiH
         Next
         rg = tbl.AddRow()
         rg.Format.Font.Bold = True
         rg.Cells(0).Format.Alignment = ParagraphAlignment.Right
         rg.Cells(0).AddParagraph("Totale")
-        rg.Cells(1).AddParagraph(LocTot.ToString("0.0"))
+        rg.Cells(1).AddParagraph(AreaTot.ToString("0.0"))
         rg.Cells(2).AddParagraph(PhiTot.ToString("0"))
 
         sec.AddParagraph("")
