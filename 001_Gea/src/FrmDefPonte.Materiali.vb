@@ -633,7 +633,7 @@ Partial Public Class FrmDefPonte
         Dim Preal As Double()
         Dim Pind As Integer()
         Dim trovato As Boolean
-        Dim camposCondiz As Boolean()
+        Dim bVisMenu As Boolean()
 
         TipMat.SetToolTip(PicGraf, "")
         ' The image is drawn at Nzoom0 times the panel size and shown at zoom Nzoom, so click
@@ -724,11 +724,11 @@ Partial Public Class FrmDefPonte
                 ' Indices below zero come from a click with no material, so no menu is shown.
                 If indOrizz < 0 Or indVert < 0 Then Exit Sub
                 MnuCopia.Visible = True
-                camposCondiz = VisMenu(indOrizz, indVert)
+                bVisMenu = VisMenu(indOrizz, indVert)
 
-                ' When camposCondiz(2) is false, only Copy stays visible. Items 0 and 1 control
+                ' When bVisMenu(2) is false, only Copy stays visible. Items 0 and 1 control
                 ' horizontal and vertical division.
-                If Not camposCondiz(2) Then
+                If Not bVisMenu(2) Then
                     MnuElim.Visible = False
                     MnuIns.Visible = False
                     MnuDivOrizz.Visible = False
@@ -737,8 +737,8 @@ Partial Public Class FrmDefPonte
                 Else
                     MnuElim.Visible = True
                     MnuIns.Visible = True
-                    MnuDivOrizz.Visible = camposCondiz(0)
-                    MnuDivVert.Visible = camposCondiz(1)
+                    MnuDivOrizz.Visible = bVisMenu(0)
+                    MnuDivVert.Visible = bVisMenu(1)
 
                     ' The colour entry is hidden for zero-conductivity materials. With several
                     ' cells selected, one such cell is enough to hide it.
