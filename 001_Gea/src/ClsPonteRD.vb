@@ -2113,10 +2113,10 @@ Public Class ClsPonteRD
 
 
         'Verifica che esista almeno un bint=2
-        Dim Bossia As Boolean = False
+        Dim bInt2 As Boolean = False
         For i As Integer = 0 To 3
             If cli.Bint(i) = 2 Then
-                Bossia = True
+                bInt2 = True
                 Exit For
             End If
         Next
@@ -2130,7 +2130,7 @@ Public Class ClsPonteRD
             End If
         Next
 
-        If Not Bossia Or Not bval Then
+        If Not bInt2 Or Not bval Then
             ris(0) = 0
             Return ris
         End If
