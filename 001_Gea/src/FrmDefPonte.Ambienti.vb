@@ -199,17 +199,17 @@ Partial Public Class FrmDefPonte
         indOrizz = ind(0)
         indVert = ind(1)
         Dim sOut, nms As String
-        Dim Nmat As ClsMateriale
+        Dim mtr As ClsMateriale
         sOut = ""
         If indOrizz >= 0 And indVert >= 0 Then
-            Nmat = ponte.Mtrl(indOrizz, indVert)
+            mtr = ponte.Mtrl(indOrizz, indVert)
             ' Lambda 0 gets no tooltip, and a negative Lambda marks an environment or cavity.
             ' NambCav results below 5 are environments, numbered from 1. From 5 on they are
             ' cavities, also numbered from 1, so 6 gives "Cavità 2".
-            If Nmat.Lambda <> 0 Then
-                If Nmat.Lambda < 0 Then
+            If mtr.Lambda <> 0 Then
+                If mtr.Lambda < 0 Then
                     Dim nc As Integer
-                    nc = ponte.NambCav(Nmat.Lambda)
+                    nc = ponte.NambCav(mtr.Lambda)
                     If nc < 5 Then
                         sOut = "Ambiente " & (nc + 1).ToString
                     Else
@@ -217,9 +217,9 @@ Partial Public Class FrmDefPonte
                     End If
 
                 Else
-                    sOut = Nmat.descr & vbCrLf
-                    sOut = sOut & "Conduttività: " & Nmat.Lambda.ToString("0.000") & "W/mK" & vbCrLf
-                    sOut = sOut & "Fatt. res. vapore: " & Nmat.Mu.ToString
+                    sOut = mtr.descr & vbCrLf
+                    sOut = sOut & "Conduttività: " & mtr.Lambda.ToString("0.000") & "W/mK" & vbCrLf
+                    sOut = sOut & "Fatt. res. vapore: " & mtr.Mu.ToString
                 End If
             End If
         End If
