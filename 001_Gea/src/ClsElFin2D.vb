@@ -72,8 +72,7 @@ Public Class ClsElFin2D
         For y As Integer = 1 To i
             iy += deltaY(y)
         Next
-        Dim coord() As Double = {ix, iy}
-        Return coord
+        Return {ix, iy}
     End Function
 
     ''' <summary>
@@ -688,12 +687,11 @@ Public Class ClsElFin2D
         If j = 0 Then j = 1
         If j + sX >= delta.Length Then j = delta.Length - sX - 1
 
-        Dim deltaX As Double = delta(j + sX)
-        dx -= deltaX
+        Dim dCella As Double = delta(j + sX)
+        dx -= dCella
         If dx < 0 Then dx = 0
 
-        Dim result() As Double = {j, dx, deltaX}
-        Return result
+        Return {j, dx, dCella}
     End Function
 
     ''' <summary>
