@@ -350,9 +350,8 @@ Public Class FrmTubi
             Select Case s
                 Case "ColDuplTratto"
                     ' Duplica il tratto
-                    Dim NuT As New ClsTubo
                     ' Clona il tubo sulla base dell'indice della COLLEZIONE DEL PROGETTO
-                    NuT = Prog.Tratti(IDtratto - 1).Clone()
+                    Dim NuT As ClsTubo = Prog.Tratti(IDtratto - 1).Clone()
                     Prog.Tratti.Add(NuT)
                     AggIdTratti()
                     GrdTratti.Rows.Add()

@@ -161,8 +161,7 @@ Module ModIO
     Public Sub ApriProg()
         ' A fresh project replaces the current one before loading.
         Prog = New ClsProgGea
-        Dim conn As New OleDbConnection
-        conn = New OleDbConnection(ZenvozoIO.StringaConn(ZenvozoIO.TipoConn.Access, sFile, ""))
+        Dim conn As New OleDbConnection(ZenvozoIO.StringaConn(ZenvozoIO.TipoConn.Access, sFile, ""))
         Try
             conn.Open()
             Prog.Apri(conn)
