@@ -67,11 +67,10 @@ Public Class FrmArchImp
     End Sub
 
     Private Sub CaricaCurve()
-        Dim grd As DataGridView = GrdCurve
-        grd.Rows.Clear()
+        GrdCurve.Rows.Clear()
         LblImp.Text = impianto.Descr
         If impianto.CurveH.Count > 0 Then
-            grd.Rows.Add(impianto.CurveH.Count)
+            GrdCurve.Rows.Add(impianto.CurveH.Count)
             With impianto
                 For I = 1 To .CurveH.Count
                     ' ScriviCurva reads the curve at IDcurva, so IDcurva must be set before each
@@ -84,7 +83,6 @@ Public Class FrmArchImp
         ' Leaves no curve selected, so CaricaPunti empties the points grid and its label.
         IDcurva = 0
         CaricaPunti()
-        grd = Nothing
         DisegnaCurve()
     End Sub
 
