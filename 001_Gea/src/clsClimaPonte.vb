@@ -573,8 +573,6 @@ Public Class ClsClimaPonte
             ' value.
             If mBint(Index) = 1 Then
                 Dim ta As Double = 20
-                Select Case IndMese
-                End Select
                 ' This is a linear blend between 20 and the outdoor temperature. With btr 0.5 and
                 ' Test -5: 20*0.5 + (-5)*0.5 = 7.5. btr 1 gives Test and btr 0 gives 20. Press is
                 ' not recomputed here.
