@@ -126,7 +126,6 @@ Partial Public Class FrmDefPonte
                 comAz.Parameters.AddWithValue("@cat", catMat)
                 readAz = comAz.ExecuteReader()
                 Do While readAz.Read
-                    readAz("azienda").ToString()
                     If readAz("azienda").ToString() = "" Or readAz("azienda").ToString() = "UTE" Then
                         RbtDatoUte.Enabled = True
                     Else
