@@ -376,7 +376,7 @@ Public Class ClsTrasp
                     ' total.
                     If mIntGas(i).idGas > 0 Then
                         'MAXWELL
-                        Dim gr As Double = 9.81 * mIntGas(i).Spess ^ 3 * x(i) * mIntGas(i).Rho ^ 2 / (te * mIntGas(i).Mu ^ 2) 'numero di Grashof
+                        Dim gr As Double = ZenvozoCostanti.g * mIntGas(i).Spess ^ 3 * x(i) * mIntGas(i).Rho ^ 2 / (te * mIntGas(i).Mu ^ 2) 'numero di Grashof
                         Dim pr As Double = mIntGas(i).Mu * mIntGas(i).C / mIntGas(i).Lambda 'numero di Prandl
                         Dim nu As Double = c2 * (gr * pr) ^ c4 'numero di Nusselt
                         ' Nusselt is floored at 1, i.e. pure conduction through the gas layer.
