@@ -57,8 +57,7 @@ Public NotInheritable Class ZenvozoRif
     End Function
 
     Public Shared Function DefUlim(orient As Integer, ZC As String, bColAnno As Byte) As Double
-        Dim base As Double = mUlim(orient)(Asc(ZC) - &H41, bColAnno)
-        Return base
+        Return mUlim(orient)(Asc(ZC) - &H41, bColAnno)
 
     End Function
 
