@@ -285,8 +285,7 @@ Public Class ClsTerra
                 mHgRif = 0
             End If
         Else
-            Dim a = Pavimento.Area * ZenvozoRif.Urif(bAnno, 2) + Z * mP * ZenvozoRif.Urif(bAnno, 1)
-            mHgRif = a
+            mHgRif = Pavimento.Area * ZenvozoRif.Urif(bAnno, 2) + Z * mP * ZenvozoRif.Urif(bAnno, 1)
         End If
     End Sub
     ''' <summary>
