@@ -146,9 +146,7 @@ Public Class ClsPareteLeto
     ''' 10, U 0.5 and Rse 0.04 give 0.12.
     ''' </summary>
     Public Function Asol(ByVal Index As Integer) As Double
-        Dim Uel As Double
-        Uel = SupEst.Alpha * mAreeOrient(Index) * mU * mRse
-        Return Uel
+        Return SupEst.Alpha * mAreeOrient(Index) * mU * mRse
     End Function
 
     ''' <summary>
@@ -156,7 +154,6 @@ Public Class ClsPareteLeto
     ''' wall orientation.
     ''' </summary>
     Public Function AsolRif(ByVal Index As Integer, ByVal bAnno As Byte) As Double
-        Dim Uel As Double
         Dim Utmp As Double
 
         ' Orientation -1 takes column 2, orientation 0 takes column 0, and any other value takes
@@ -170,8 +167,7 @@ Public Class ClsPareteLeto
                 Utmp = ZenvozoRif.Urif(bAnno, 1)
         End Select
 
-        Uel = SupEst.Alpha * mAreeOrient(Index) * Utmp * mRse
-        Return Uel
+        Return SupEst.Alpha * mAreeOrient(Index) * Utmp * mRse
     End Function
 
     Public Overrides Sub Apri(ByVal cnn As SQLiteConnection, ByVal tabella As String, ByVal tabellaMat As String, ByVal ID As Integer, ByVal IDpar As Integer, Optional cat As String = "")
