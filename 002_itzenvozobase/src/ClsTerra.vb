@@ -174,7 +174,7 @@ Public Class ClsTerra
 
 
     Public Overridable Sub CalcLs()
-        Dim d, lambdaf, lambdaw As Double
+        Dim d As Double
         ' A zero floor U is replaced in place by 4.761904761904762, so lambda / U stays finite.
         ' With lambda 2 this adds 0.42 to the floor's D, and the replaced U stays on Pavimento.
         If Pavimento.U = 0 Then Pavimento.U = 4.761904761904762
@@ -230,8 +230,6 @@ Public Class ClsTerra
                 If Muri(i).D >= Pavimento.D Then
                     Muri(i).Ub = 2 * mTerra.Lambda * (1 + 0.5 * Pavimento.D / (Pavimento.D + Muri(i).Z)) * Math.Log(Muri(i).Z / Muri(i).D + 1) / (Math.PI * Muri(i).Z)
                 Else
-                    lambdaf = 0.5 * Muri(i).D / (Muri(i).D + Muri(i).Z)
-                    lambdaw = Math.Log(Muri(i).Z / Muri(i).D + 1)
                     Muri(i).Ub = 2 * mTerra.Lambda * (1 + 0.5 * Muri(i).D / (Muri(i).D + Muri(i).Z)) * Math.Log(Muri(i).Z / Muri(i).D + 1) / (Math.PI * Muri(i).Z)
                 End If
             End If
