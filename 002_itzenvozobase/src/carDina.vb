@@ -649,7 +649,6 @@ Public Class ClsCompl
   End Function
 
   Function CotgH() As ClsCompl
-    Dim w As New ClsCompl(0, 0)
     ' (e^z + e^−z) / (e^z − e^−z), the hyperbolic cotangent.
     Return DivCompl(SommaCompl(Espon(), Opposto.Espon), SommaCompl(Espon(), Opposto.Espon.Opposto))
   End Function
