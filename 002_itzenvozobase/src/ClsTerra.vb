@@ -579,10 +579,10 @@ Public Class ClsTerra
                 Pavimento.Area = dr("area")
                 Muri(0).P = dr("perimetro")
             Catch
-                Dim lamp As Double = dr("largh")
-                Dim lung As Double = dr("lungh")
-                Pavimento.Area = lung * lamp
-                Muri(0).P = 2 * (lung + lamp)
+                Dim largh As Double = dr("largh")
+                Dim lungh As Double = dr("lungh")
+                Pavimento.Area = lungh * largh
+                Muri(0).P = 2 * (lungh + largh)
             End Try
             mTerra.cat = "TRN"
             mTerra.descr = "Terreno"
