@@ -919,46 +919,46 @@ Public Class ClsClima
     End Sub
     Private Sub CalcOmega(latit As Double)
         ' Calcola il semi angolo al tramonto in radianti per Tau(1)
-        Dim tauSup, tauInf, inf As Integer
-        Dim OmegaSup, OmegaInf As Double
+        Dim latArrot, latInf, latSup As Integer
+        Dim OmegaInf, OmegaSup As Double
         Dim cmm1, cmm2 As OleDb.OleDbCommand
         Dim dtr1, dtr2 As OleDb.OleDbDataReader
 
         ' Assigning a Double to an Integer rounds it. The branch then picks the two consecutive
         ' integer latitudes around latit. For example, 43.7 rounds to 44 and gives 43–44; 43.2
         ' gives 43–44 as well.
-        tauSup = latit
-        If latit < tauSup Then
-            tauInf = tauSup - 1
-            inf = tauSup
+        latArrot = latit
+        If latit < latArrot Then
+            latInf = latArrot - 1
+            latSup = latArrot
         Else
-            tauInf = tauSup
-            inf = tauSup + 1
+            latInf = latArrot
+            latSup = latArrot + 1
         End If
         ' The omegaS table is read only between 37 and 47, so latitudes outside that range use the
         ' nearest end pair.
-        If tauInf < 37 Then
-            tauInf = 37
-            inf = 38
+        If latInf < 37 Then
+            latInf = 37
+            latSup = 38
         End If
-        If inf > 47 Then
-            inf = 47
-            tauInf = 46
+        If latSup > 47 Then
+            latSup = 47
+            latInf = 46
         End If
         ' i valori di latitudine sono multiplo intero senza decimali
-        cmm1 = New OleDb.OleDbCommand(String.Format("SELECT * FROM omegaS WHERE lat={0}", tauInf), mConnCli)
+        cmm1 = New OleDb.OleDbCommand(String.Format("SELECT * FROM omegaS WHERE lat={0}", latInf), mConnCli)
         dtr1 = cmm1.ExecuteReader()
         dtr1.Read()
-        cmm2 = New OleDb.OleDbCommand(String.Format("SELECT * FROM omegaS WHERE lat={0}", inf), mConnCli)
+        cmm2 = New OleDb.OleDbCommand(String.Format("SELECT * FROM omegaS WHERE lat={0}", latSup), mConnCli)
         dtr2 = cmm2.ExecuteReader()
         dtr2.Read()
         Dim K As Integer
         For K = 1 To 12
-            OmegaSup = dtr1.Item(K)
-            OmegaInf = dtr2.Item(K)
+            OmegaInf = dtr1.Item(K)
+            OmegaSup = dtr2.Item(K)
             ' Columns 1 to 12 of omegaS are the months. The interpolated angle is in degrees and
             ' is stored in radians.
-            mOmegaSol(K) = Interp(latit, tauInf, inf, OmegaSup, OmegaInf) * Math.PI / 180
+            mOmegaSol(K) = Interp(latit, latInf, latSup, OmegaInf, OmegaSup) * Math.PI / 180
         Next
         dtr1.Close()
         dtr2.Close()
