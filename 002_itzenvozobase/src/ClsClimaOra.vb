@@ -566,7 +566,7 @@ Public Class ClsClimaOra
         ReDim mVventOra(mNt)
     End Sub
     Private Sub CalcRadDiff()
-        Dim e0, a, b, c, d, S0, CoseZeta, Theta As Double
+        Dim e0, a, b, c, d, S0, irrExtra, Theta As Double
         Dim indice As Integer
         Dim pDiffIrr(mNt) As Double
         Dim appr, b0, b1 As Double
@@ -578,17 +578,17 @@ Public Class ClsClimaOra
         S0 = 1367
         indice = 0
         For giorno As Integer = 1 To 365
-            ' Day angle; Theta is reused below for the sun altitude once CoseZeta no longer
+            ' Day angle; Theta is reused below for the sun altitude once irrExtra no longer
             ' needs it.
             Theta = 2 * Math.PI * (giorno - 1) / 365
             ' Extraterrestrial irradiance with the yearly distance correction: on day 1 the
             ' factor is 1.03505, giving about 1415.
-            CoseZeta = S0 * (e0 + a * Math.Cos(Theta) + b * Math.Sin(Theta) + c * Math.Cos(2 * Theta) + d * Math.Sin(2 * Theta))
+            irrExtra = S0 * (e0 + a * Math.Cos(Theta) + b * Math.Sin(Theta) + c * Math.Cos(2 * Theta) + d * Math.Sin(2 * Theta))
             For j As Integer = 1 To 24
                 Theta = PosSole(giorno, j)(0)
                 ' Extraterrestrial value on a horizontal plane; zero or negative when the sun
                 ' is below the horizon.
-                appr = CoseZeta * Math.Sin(Theta)
+                appr = irrExtra * Math.Sin(Theta)
                 indice = indice + 1
                 If appr > 0 Then
                     pDiffIrr(indice) = mRadOraOrient(indice, 0) / appr
