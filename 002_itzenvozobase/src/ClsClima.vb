@@ -343,7 +343,7 @@ Public Class ClsClima
         Dim K, Somma As Double
         Dim TmaxStr(12) As Double
         Dim I, J, strMin As Integer
-        Dim sigmaBin, intrseco As Double
+        Dim sogliaBin, intrseco As Double
 
         ' The correction grows with the gap between the January mean and the design temperature.
         ' It is added in full to January and at half weight to February and December.
@@ -360,7 +360,7 @@ Public Class ClsClima
         ' A bin is kept only while its density is above 0.015. The peak density 1/(σ·√(2π))
         ' exceeds 0.015 only while σ is below about 26.6; otherwise the search loops below do not
         ' run.
-        sigmaBin = 0.015
+        sogliaBin = 0.015
         ' The Double is rounded to the nearest integer, with halves going to even. The downward
         ' search then starts at the January mean.
         mBinMin = mTe(1)
@@ -368,18 +368,18 @@ Public Class ClsClima
         ' Each step lowers the bin while the density stays above the threshold. The step that
         ' drops it below is undone, so mBinMin ends at the lowest bin still above it. The July
         ' search for mBinMax works the same way upwards.
-        While K > sigmaBin
+        While K > sogliaBin
             mBinMin -= 1
             K = KbinMese(mBinMin, 1, TmaxStr(1))
-            If K < sigmaBin Then mBinMin += 1
+            If K < sogliaBin Then mBinMin += 1
         End While
 
         mBinMax = mTe(7)
         K = KbinMese(mBinMax, 7, TmaxStr(7))
-        While K > sigmaBin
+        While K > sogliaBin
             mBinMax += 1
             K = KbinMese(mBinMax, 7, TmaxStr(7))
-            If K < sigmaBin Then mBinMax -= 1
+            If K < sogliaBin Then mBinMax -= 1
         End While
 
         ' Both arrays are indexed by month and by bin − mBinMin, so bin mBinMin maps to column 0.
@@ -390,7 +390,7 @@ Public Class ClsClima
             Somma = 0
             For J = mBinMin To mBinMax
                 K = KbinMese(J, I, TmaxStr(I))
-                If K > sigmaBin Then
+                If K > sogliaBin Then
                     Somma += K
                     ' K·24·days gives hours in the bin. After the division by Somma below, each
                     ' row holds the bin's share of the month's heating hours. For example, with a
