@@ -342,7 +342,7 @@ Public Class ClsClima
         ' needs mTe, mTprog, mIrr and mRisc to be current.
         Dim K, Somma As Double
         Dim TmaxStr(12) As Double
-        Dim I, J, strMin As Integer
+        Dim I, J, bin As Integer
         Dim sogliaBin, intrseco As Double
 
         ' The correction grows with the gap between the January mean and the design temperature.
@@ -399,11 +399,11 @@ Public Class ClsClima
                     mTbinW(I, J - mBinMin) = K * 24 * GiorniMese(I)
                 End If
             Next J
-            For strMin = mBinMin To mBinMax
+            For bin = mBinMin To mBinMax
                 ' The division also runs on bins below the threshold, which stay 0. A month with
                 ' no bin above the threshold leaves Somma at 0.
-                mTbinH(I, strMin - mBinMin) = mTbinH(I, strMin - mBinMin) / Somma
-                mTbinW(I, strMin - mBinMin) = mTbinW(I, strMin - mBinMin) / Somma
+                mTbinH(I, bin - mBinMin) = mTbinH(I, bin - mBinMin) / Somma
+                mTbinW(I, bin - mBinMin) = mTbinW(I, bin - mBinMin) / Somma
             Next
         Next
 
