@@ -260,8 +260,6 @@ Public Class ClsPareteBase
         ecmd.Connection = cnn
         ecmd.CommandText = C
         Dim DR As SQLiteDataReader
-        ecmd.Connection = cnn
-        ecmd.CommandText = C
         Try
             DR = ecmd.ExecuteReader()
         Catch
