@@ -481,7 +481,7 @@ Public Class ClsPareteBase
     ''' CREATE TABLE has no IF NOT EXISTS here, so this throws if either table already exists.
     ''' </summary>
     Public Overridable Sub CreaTab(ByVal cnn As SQLiteConnection, ByVal tabella As String)
-        Dim strCreaPartAletT As String = String.Format("CREATE TABLE {0} (
+        Dim sSql As String = String.Format("CREATE TABLE {0} (
         ID INTEGER DEFAULT 0,
         IDpar INTEGER DEFAULT 0,
         descr TEXT,
@@ -490,7 +490,7 @@ Public Class ClsPareteBase
         massaSup DOUBLE DEFAULT 0,
         area DOUBLE DEFAULT 0)", tabella)
 
-        Dim ecmd As New SQLiteCommand(strCreaPartAletT, cnn)
+        Dim ecmd As New SQLiteCommand(sSql, cnn)
         ecmd.ExecuteNonQuery()
 
         ecmd.CommandText = String.Format("CREATE TABLE {0}Mat (
