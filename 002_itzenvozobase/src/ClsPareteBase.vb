@@ -522,8 +522,7 @@ Public Class ClsPareteIris
 		OUT.descr = Me.descr
 		OUT.Orient = Me.mOrient
 		For Each m In Me.materiali
-			Dim mat As ClsMateriale = m.Clone
-			OUT.materiali.Add(mat)
+			OUT.materiali.Add(m.Clone)
 		Next
 
 		' Unlike the base Clone, the source itself is recalculated here, so its own Spess,

@@ -45,8 +45,7 @@ Public Class ClsPareteLeto
             descr = .descr
             mOrient = .Orient
             For Each m As ClsMateriale In .materiali
-                Dim mc As ClsMateriale = m.Clone
-                materiali.Add(mc)
+                materiali.Add(m.Clone)
             Next
 
             ' The mass is computed from the copied layers, but mMassaSup is then overwritten with
@@ -89,8 +88,7 @@ Public Class ClsPareteLeto
         pLeto.descr = descr
         pLeto.Orient = mOrient
         For Each m As ClsMateriale In materiali
-            Dim mc As ClsMateriale = m.Clone
-            pLeto.materiali.Add(mc)
+            pLeto.materiali.Add(m.Clone)
         Next
         If materiali.Any() Then
             pLeto.CalcMassaSup()
