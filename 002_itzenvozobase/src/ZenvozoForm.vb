@@ -187,8 +187,7 @@ Public NotInheritable Class ZenvozoForm
         frm.BackColor = frmCol.ColSfondo
         frm.Icon = icona
 
-        Dim frmControlli = frm.Controls
-        ZenvozoForm.ColControlli(frmControlli, frmCol)
+        ZenvozoForm.ColControlli(frm.Controls, frmCol)
 
     End Sub
     ''' <summary>
