@@ -231,8 +231,8 @@ Public NotInheritable Class ZenvozoForm
                         .RowHeadersDefaultCellStyle.BackColor = frmCol.ColDett
                         .ColumnHeadersDefaultCellStyle.ForeColor = frmCol.ColDettTesti
                         .RowHeadersDefaultCellStyle.ForeColor = frmCol.ColDettTesti
-                        DirectCast(c, DataGridView).DefaultCellStyle.BackColor = SystemColors.Window
-                        DirectCast(c, DataGridView).DefaultCellStyle.ForeColor = SystemColors.ControlText
+                        .DefaultCellStyle.BackColor = SystemColors.Window
+                        .DefaultCellStyle.ForeColor = SystemColors.ControlText
                         .DefaultCellStyle.SelectionBackColor = frmCol.ColSel
                         .DefaultCellStyle.SelectionForeColor = frmCol.ColSelTesti
                         'celle non-readonly e solo se non anche griglia readonly
@@ -242,7 +242,7 @@ Public NotInheritable Class ZenvozoForm
                         ' is editable.
                         If Not .ReadOnly Then
 
-                            For Each dcol In From x As DataGridViewColumn In DirectCast(c, DataGridView).Columns.OfType(Of DataGridViewColumn)() Where Not x.ReadOnly
+                            For Each dcol In From x As DataGridViewColumn In .Columns.OfType(Of DataGridViewColumn)() Where Not x.ReadOnly
                                 dcol.DefaultCellStyle.BackColor = Color.LightYellow
                             Next
 
