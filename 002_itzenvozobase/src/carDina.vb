@@ -233,8 +233,7 @@ Public Class ClsCarDina
     If Bdina = 1 Then
       ' ToString follows the current culture, so each number passes through VirgPunto before it
       ' goes into the SQL text.
-      Dim tx As String = "UPDATE carDina SET tipo=" & mTipo & ", tipoUM=" & mTipoUM & ", lambdaD=" & VirgPunto(mLambdaD.ToString) & ", Ft=" & VirgPunto(mFt.ToString) & ", Fw=" & VirgPunto(mFw.ToString) & ", W100=" & VirgPunto(mW100.ToString) & ", Wrif=" & VirgPunto(mWrif.ToString) & ", URrif=" & VirgPunto(mURrif.ToString) & ", Tprog=" & VirgPunto(mTprog.ToString) & ", URprog=" & VirgPunto(mURprog.ToString) & " WHERE ID=" & ID & " AND IDpar=" & IDpar & " AND nr=" & nr
-      cmd.CommandText = tx
+      cmd.CommandText = "UPDATE carDina SET tipo=" & mTipo & ", tipoUM=" & mTipoUM & ", lambdaD=" & VirgPunto(mLambdaD.ToString) & ", Ft=" & VirgPunto(mFt.ToString) & ", Fw=" & VirgPunto(mFw.ToString) & ", W100=" & VirgPunto(mW100.ToString) & ", Wrif=" & VirgPunto(mWrif.ToString) & ", URrif=" & VirgPunto(mURrif.ToString) & ", Tprog=" & VirgPunto(mTprog.ToString) & ", URprog=" & VirgPunto(mURprog.ToString) & " WHERE ID=" & ID & " AND IDpar=" & IDpar & " AND nr=" & nr
       cmd.ExecuteNonQuery()
     End If
     If Bdina = 2 Then
@@ -288,8 +287,7 @@ Public Class ClsCarDina
     End Try
 
     If Bdina = 1 Then
-      Dim tx As String = "UPDATE carDina SET tipo=" & mTipo & ", tipoUM=" & mTipoUM & ", lambdaD=" & VirgPunto(mLambdaD.ToString) & ", Ft=" & VirgPunto(mFt.ToString) & ", Fw=" & VirgPunto(mFw.ToString) & ", W100=" & VirgPunto(mW100.ToString) & ", Wrif=" & VirgPunto(mWrif.ToString) & ", URrif=" & VirgPunto(mURrif.ToString) & ", Tprog=" & VirgPunto(mTprog.ToString) & ", URprog=" & VirgPunto(mURprog.ToString) & " WHERE ID=" & ID & " AND IDpar=" & IDpar & " AND nr=" & nr
-      cmd.CommandText = tx
+      cmd.CommandText = "UPDATE carDina SET tipo=" & mTipo & ", tipoUM=" & mTipoUM & ", lambdaD=" & VirgPunto(mLambdaD.ToString) & ", Ft=" & VirgPunto(mFt.ToString) & ", Fw=" & VirgPunto(mFw.ToString) & ", W100=" & VirgPunto(mW100.ToString) & ", Wrif=" & VirgPunto(mWrif.ToString) & ", URrif=" & VirgPunto(mURrif.ToString) & ", Tprog=" & VirgPunto(mTprog.ToString) & ", URprog=" & VirgPunto(mURprog.ToString) & " WHERE ID=" & ID & " AND IDpar=" & IDpar & " AND nr=" & nr
       cmd.ExecuteNonQuery()
     End If
     If Bdina = 2 Then
