@@ -29,12 +29,6 @@ Public NotInheritable Class ZenvozoUtil
         oreCum = oreCum - GiorniMese(mese) * 24
         Dim giorno As Integer = (ore - oreCum) \ 24 + 1
         Dim ora As Integer = ore - oreCum - (giorno - 1) * 24
-        ' An hour count of exactly 8760 would make the month loop run to month 13, for which
-        ' GiorniMese returns 31. The year loop above already reduces it to 0, and forcing month 1
-        ' here keeps an invalid month from being used.
-        If ore = 8760 Then
-            meseData = 1
-        End If
         Return New DateTime(2015 + anni, meseData, giorno, ora, 0, 0)
     End Function
 
