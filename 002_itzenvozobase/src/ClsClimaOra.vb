@@ -269,8 +269,6 @@ Public Class ClsClimaOra
                 mAlt = dtRead("Alt")
                 CalcLat()
             End If
-            dtRead.Close()
-            conn.Close()
             Finally
                 If dtRead IsNot Nothing Then dtRead.Close()
                 conn.Close()
@@ -304,8 +302,6 @@ Public Class ClsClimaOra
                 mVventOra(r) = dtRead("vVent")
                 r = r + 1
             End While
-            dtRead.Close()
-            conn.Close()
             Finally
                 If dtRead IsNot Nothing Then dtRead.Close()
                 conn.Close()
