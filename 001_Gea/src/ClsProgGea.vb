@@ -21,8 +21,6 @@ Public Class ClsProgGea
 
    Public Function Clone() As ClsProgGea
       Dim clPrg As New ClsProgGea
-      clPrg.IDlocSfavH = mIdLocSfavH
-      clPrg.SigmaH = mSigmaH
       For Each ir As ClsImpRad In Impianti
          clPrg.Impianti.Add(ir.Clone)
       Next
@@ -38,6 +36,9 @@ Public Class ClsProgGea
       For Each tr As ClsTubo In Tratti
          clPrg.Tratti.Add(tr.Clone)
       Next
+      ' Set once the rooms are copied: both setters index the copy's rooms.
+      clPrg.IDlocSfavH = mIdLocSfavH
+      clPrg.SigmaH = mSigmaH
       Return clPrg
    End Function
 
@@ -161,6 +162,7 @@ Public Class ClsProgGea
          Locali.Add(lc)
       End While
       rId.Close()
+      Collettori.Clear()
       cmd.CommandText = "SELECT * FROM gruppi ORDER BY ID"
       Try
          rId = cmd.ExecuteReader
@@ -187,6 +189,8 @@ Public Class ClsProgGea
       End If
       cmd.CommandText = "SELECT * FROM tratti ORDER BY ID"
       isTubi = False
+      Tratti.Clear()
+      Tubi.Clear()
       ' When the tratti table is missing, runs are read from tubi and each is linked to the
       ' project pipe with the same ID.
       Try

@@ -49,6 +49,8 @@ Public Class ProgettoTests
         Prog.CalcTubi(2)
         Prog.Tratti(1).Calcola()
         Dim prima = Prog
+        ' The copy keeps the least favoured room.
+        Assert.Equal(1, prima.Clone().Locali(1).BrifH)
 
         sFile = Path.Combine(Path.GetTempPath(), Guid.NewGuid.ToString & ".gea")
         ' The save ends with a message box: a timer on this thread closes it.
@@ -57,6 +59,11 @@ Public Class ProgettoTests
             SalvaProg()
         End Using
         ApriProg()
+        ' Opening into the same object again replaces what it holds.
+        Dim cn As New OleDb.OleDbConnection(ZenvozoIO.StringaConn(ZenvozoIO.TipoConn.Access, sFile, ""))
+        cn.Open()
+        Prog.Apri(cn)
+        cn.Close()
         File.Delete(sFile)
 
         Assert.NotSame(prima, Prog)
@@ -74,6 +81,7 @@ Public Class ProgettoTests
             Assert.Equal(1.4, .nodo.mat(2)(1).Lambda, 9)
             Assert.Equal(21, .cli.Temper(1), 9)
         End With
+        Assert.Equal({1, 2, 1}, {Prog.Collettori.Count, Prog.Tratti.Count, Prog.Tubi.Count})
         Assert.Equal("Collettore A", Prog.Collettori(0).Descr)
         Assert.Equal("PE-X 32x3", Prog.Tubi(0).Descr)
         For i = 0 To 1
