@@ -398,7 +398,7 @@ Public Class ClsFinestra
         Dim x As Double = angSole / 90
         Dim tau1 As Double = 1 - 1 / 4 / mQ * x * x
         If x > 0 Then
-            tau1 += -8 * Math.Exp((5.2 + 0.7 * mQ) * Math.Log(x)) + (7 + 1 / 4 / mQ) * Math.Exp((5.26 + 0.06 * NrVetri + (0.73 + 0.04 * NrVetri)) * mQ * Math.Log(x))
+            tau1 += -8 * Math.Exp((5.2 + 0.7 * mQ) * Math.Log(x)) + (7 + 1 / 4 / mQ) * Math.Exp((5.26 + 0.06 * NrVetri + (0.73 + 0.04 * NrVetri) * mQ) * Math.Log(x))
         End If
         If tau1 < 0 Then tau1 = 0
         ' Weights the fixed diffuse factor and the angle-dependent direct factor by irradiance.
@@ -981,6 +981,7 @@ Public Class ClsFinestra
         Dim i As Integer = CInt(DR.Item("orient"))
         mNr(i) = CInt(DR.Item("nr"))
         mAreaTot += mArea * mNr(i)
+        mNrTot += mNr(i)
         With ombre
             For j As Integer = 0 To 2
                 Try

@@ -67,14 +67,15 @@ Public Class ClsScherm
                     .ExecuteNonQuery()
                 Else
                     ' Any other error is taken as the older layout keyed on IDfin; the column is
-                    ' renamed and the insert retried, and if that also fails the row is not saved
-                    ' and no error reaches the caller.
+                    ' renamed and the insert retried, and if that also fails the original error is
+                    ' raised.
                     Try
                         'sistemazione 2.3.5.3
                         Dim cmd2 As New SQLiteCommand("ALTER TABLE finScherm RENAME COLUMN IDfin TO ID", cnn)
                         cmd2.ExecuteNonQuery()
                         .ExecuteNonQuery()
                     Catch
+                        Throw ex
                     End Try
                 End If
             End Try
@@ -311,8 +312,8 @@ Public Class ClsScherm
             Tau = mFattori(mBtrasm - 1, mTipo, 0)
             Rho = mFattori(mBtrasm - 1, mTipo, 1)
         Catch
-            mTau = 0
-            mRho = 0
+            Tau = 0
+            Rho = 0
         End Try
     End Sub
     Private Sub CalcRid()

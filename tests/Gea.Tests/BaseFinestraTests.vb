@@ -33,6 +33,9 @@ Public Class BaseFinestraTests
         f.scherm.TipoCalc = 2 : f.scherm.Btrasm = 2 : f.scherm.Tipo = 1
         f.CalcGglSh()
         Assert.Equal(0.4439, f.GglSh, 4)
+        ' No transmission class: tau and rho 0, so alpha 1.
+        f.scherm.Btrasm = 0
+        Assert.Equal(1.0, f.scherm.Alpha)
     End Sub
 
     ' EN 673, 4-16-4 air, low-e 0.1 on face 3: hr = 4·sigma·283.15^3/(1/0.837 + 1/0.1 - 1) = 0.5050,
@@ -55,6 +58,10 @@ Public Class BaseFinestraTests
         f(2) = 1
         f.ombre.Ang(1, 2) = 30
         Assert.Equal(0.68804, f.Asol(2, 7), 5)
+        ' Direct transmittance at 45 deg, q 2, two panes (x 0.5): 1 - x^2/(4q) - 8x^(5.2 + 0.7q)
+        ' + (7 + 1/(4q))x^(5.26 + 0.06·2 + (0.73 + 0.04·2)q) = 1 - 0.03125 - 0.08247 + 7.125·x^7 = 0.94194.
+        f.Q = 2
+        Assert.Equal(0.94194, f.Fw(0, 1, 45), 5)
     End Sub
 
     ' Saved into a new archive (the tables are made on the first save) and read back.
@@ -69,6 +76,15 @@ Public Class BaseFinestraTests
             g.Apri(cn, 1)
             Assert.Equal(2.00889, g.U, 5)
             Assert.Equal(1.8, g.trasp.U)
+            ' The orientation rows read back give the total count.
+            f(2) = 1 : f(4) = 2
+            f.SalvaOrient(cn, 1)
+            Using dr = New SQLiteCommand("SELECT * FROM finOrient WHERE ID=1", cn).ExecuteReader()
+                While dr.Read()
+                    g.ApriOrient(dr)
+                End While
+            End Using
+            Assert.Equal(3, g.NrTot)
         End Using
         ' A shutter, a gas cavity and the glazing joint saved into an archive still without their tables.
         f.oscur.TipoTapp = 1 : f.oscur.Perm = 2
@@ -83,6 +99,17 @@ Public Class BaseFinestraTests
             o.Apri(cn, 1) : gas.Apri(cn, 1, 1) : gt.Apri(cn, 1, 1)
             Assert.Equal({0.12, 0.016, 0.06, 1}, {o.DeltaR, gas.Spess, gt.psi, gt.bMiglio})
         End Using
+        ' A read-only archive: the screen's failed insert reaches the caller.
+        Dim sola = Path.GetTempFileName()
+        Using cn As New SQLiteConnection("Data Source=" & sola)
+            cn.Open()
+            f.scherm.CreaTab(cn)
+        End Using
+        Using cn As New SQLiteConnection("Data Source=" & sola & ";Read Only=True")
+            cn.Open()
+            Assert.ThrowsAny(Of Exception)(Sub() f.scherm.Salva(cn, 1))
+        End Using
+        File.Delete(sola)
         ' An archive without the frame and glazing tables (made on saving), then one whose glazing table has no g
         ' (added on saving); a glazing row without g opens.
         For Each ddl In {"SELECT 1", "CREATE TABLE finTrasp (ID, nrVetri, incl, Ag, Ug, descr, bCalcU, bCalcG)"}
