@@ -525,8 +525,8 @@ Public Class ClsTerra
         CalcLs()
     End Sub
     ''' <summary>
-    ''' This reads the caller's current row without advancing DR. Walls are appended to the existing
-    ''' list, not cleared first.
+    ''' This reads the caller's current row without advancing DR. The walls read replace the existing
+    ''' list.
     ''' </summary>
     Public Overridable Sub Apri(ByVal DR As OleDb.OleDbDataReader, ByRef cnn As OleDb.OleDbConnection, ByVal ID As Integer, ByVal IDterr As Integer)
         descr = DR("descr").ToString
@@ -547,6 +547,7 @@ Public Class ClsTerra
             cmm.CommandText = "SELECT * FROM terraElem WHERE ID=" & ID & " ORDER BY tipoPar"
         End If
         Dim drElem As OleDb.OleDbDataReader = cmm.ExecuteReader()
+        Muri.Clear()
         While drElem.Read()
             tmp = New ClsElemTerra
             Select Case CInt(drElem("tipoPar"))

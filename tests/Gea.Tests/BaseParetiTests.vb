@@ -107,6 +107,17 @@ Public Class BaseParetiTests
         t.TipoTerr = 2
         Assert.Equal(0.30738, t.Pavimento.Ub, 5)
         Assert.Equal(30.738, t.Hg, 3)
+        ' Saved, then read from the caller's row into a new ground: its one wall replaces the default one.
+        Prepara()
+        Dim cn As New OleDb.OleDbConnection(ZenvozoIO.StringaConn(ZenvozoIO.TipoConn.OleDb, Path.GetTempFileName))
+        cn.Open()
+        t.Salva(cn, 1)
+        Dim a As New ClsTerra(0), dr = New OleDb.OleDbCommand("SELECT * FROM terra WHERE ID=1", cn).ExecuteReader()
+        dr.Read()
+        a.Apri(dr, cn, 1, 0)
+        dr.Close()
+        cn.Close()
+        Assert.Equal({1, 40}, {a.Muri.Count, a.Muri(0).P})
     End Sub
 
     ' EN ISO 10456: lambda = lambdaD·exp(fT (T - 10))·exp(fpsi (psi(80 %) - psi(50 %))); brick (ft row 6):
