@@ -473,7 +473,7 @@ Public Class FrmLocali
                 Try : Loc.IDcurvaH = Cell.Value.ToString : Catch : End Try
             Case "ColMhUp" : Loc.MhUp = Cell.Value
             Case "ColNcirc" : Loc.Ncirc = Cell.Value
-            Case "ColDeltaPh" : Loc.circuito.Rh = Cell.Value
+            Case "ColDeltaPh" : Loc.circuito.Rh = Cell.Value * If(bMMca = 1, ZenvozoCostanti.g, 1)
         End Select
 
         ' Only an edit to the worst room (BrifH = 1) reruns Prog.Calcola for all rooms. Other

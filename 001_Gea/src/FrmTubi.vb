@@ -462,8 +462,9 @@ Public Class FrmTubi
             Case "ColRh"
                 'Perdita di carico specifica
                 ZenvozoForm.ValCella(bCella.Value, 0, -1, 0)
-                ' Val accepts only a period as decimal separator, hence VirgPunto first.
-                T.Rh = Val(ZenvozoUtil.VirgPunto(bCella.Value.ToString))
+                ' Val accepts only a period as decimal separator, hence VirgPunto first. Shown in mm
+                ' c.a./m when bMMca is 1, Rh is held in Pa/m.
+                T.Rh = Val(ZenvozoUtil.VirgPunto(bCella.Value.ToString)) * If(bMMca = 1, ZenvozoCostanti.g, 1)
                 ' Aggiorna automaticamente la dati per la tubazione entrante
             Case "ColLungh"
                 ' Lunghezza del tratto
@@ -826,8 +827,8 @@ Public Class FrmTubi
     End Sub
 
     ''' <summary>
-    ''' Writes the edit back to loss IDpl of the section chosen in CboTratti. IDpl comes from the
-    ''' last CellClick on this grid. Editing column 0, the description, does not recalculate the
+    ''' Writes the edit back to loss IDpl of the section chosen in CboTratti. IDpl is taken from the
+    ''' edited row's header. Editing column 0, the description, does not recalculate the
     ''' sections.
     ''' </summary>
     Private Sub GrdPerditeLocTratto_CellEndEdit(sender As Object, e As DataGridViewCellEventArgs) Handles GrdPerditeLocTratto.CellEndEdit
@@ -837,6 +838,7 @@ Public Class FrmTubi
 
         If e.RowIndex < 0 Then Exit Sub
 
+        IDpl = GrdPerditeLocTratto.Rows(e.RowIndex).HeaderCell.Value
         PL = Prog.Tratti(CboTratti.SelectedIndex).PerditeLoc(IDpl - 1)
 
         bCella = GrdPerditeLocTratto.Rows(e.RowIndex).Cells(e.ColumnIndex)
@@ -852,7 +854,7 @@ Public Class FrmTubi
             Case "ColPl"
                 ' Perdita localizzata
                 ZenvozoForm.ValCella(bCella.Value, 0, -1, 0)
-                PL.Ph = Val(ZenvozoUtil.VirgPunto(bCella.Value.ToString))
+                PL.Ph = Val(ZenvozoUtil.VirgPunto(bCella.Value.ToString)) * If(bMMca = 1, ZenvozoCostanti.g / 100, 1)
         End Select
         'Ricalcola
         ' Se Ph è zero ricalcola la perdita dal coefficiente K

@@ -153,4 +153,19 @@ Public Class LocaliTests
         p.Calcola()
         Assert.Equal(0.8, p.Locali(1).Clone.SigmaH, 0.01)
     End Sub
+
+    ' The unit loss typed in mm c.a./m (the default display) is held in Pa/m.
+    <Fact>
+    Public Sub PerditaUnitariaDigitataInMmCa()
+        Dim p = NuovoProg()
+        p.AggiungiVano()
+        p.Locali(0).IDimp = 1 : p.Locali(0).Area = 10 : p.Locali(0).PhiH = 500
+        Using frm As New FrmLocali
+            GetType(FrmLocali).GetMethod("Carica", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(frm, Nothing)
+            Dim grd = CType(frm.Controls.Find("GrdLocali", True)(0), DataGridView)
+            grd.Rows(0).Cells("ColDeltaPh").Value = 10
+            GetType(DataGridView).GetMethod("OnCellEndEdit", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(grd, {New DataGridViewCellEventArgs(grd.Columns("ColDeltaPh").Index, 0)})
+        End Using
+        Assert.Equal(10 * ZenvozoCostanti.g, p.Locali(0).circuito.Rh, 9)
+    End Sub
 End Class

@@ -1,5 +1,6 @@
 Imports System.Data.OleDb
 Imports System.Data.SQLite
+Imports System.Reflection
 Imports System.Windows.Forms
 Imports Gea
 
@@ -90,6 +91,30 @@ Public Class TubiTests
         p.Tratti(0).Mh = 240
         p.CalcTubi(1)
         Assert.Equal(240, p.Tratti(0).Mh)
+    End Sub
+
+    ' In mm c.a. (the default display) a section's unit loss and a fitting's loss typed in the grids are held
+    ' in Pa/m and hPa; the fitting's row is reached with the keyboard, never clicked, and takes its own edit.
+    <Fact>
+    Public Sub PerditeDigitateInMmCa()
+        Dim p = LocaliTests.NuovoProg()
+        p.Tratti.Add(New ClsTubo With {.Descr = "Montante"})
+        p.Tratti(0).PerditeLoc.AddRange({New ClsPerditeLoc, New ClsPerditeLoc})
+        Dim fine = Sub(g As DataGridView, col As String, riga As Integer)
+                       g.Rows(riga).Cells(col).Value = 10
+                       GetType(DataGridView).GetMethod("OnCellEndEdit", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(g, {New DataGridViewCellEventArgs(g.Columns(col).Index, riga)})
+                   End Sub
+        Using frm As New FrmTubi
+            GetType(FrmTubi).GetMethod("Carica", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(frm, Nothing)
+            Dim tratti = CType(frm.Controls.Find("GrdTratti", True)(0), DataGridView)
+            GetType(DataGridView).GetMethod("OnRowEnter", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(tratti, {New DataGridViewCellEventArgs(0, 0)})
+            fine(tratti, "ColRh", 0)
+            CType(frm.Controls.Find("CboTratti", True)(0), ComboBox).SelectedIndex = 0
+            fine(CType(frm.Controls.Find("GrdPerditeLocTratto", True)(0), DataGridView), "ColPl", 1)
+        End Using
+        Assert.Equal(10 * ZenvozoCostanti.g, p.Tratti(0).Rh, 9)
+        Assert.Equal(0, p.Tratti(0).PerditeLoc(0).Ph)
+        Assert.Equal(0.1 * ZenvozoCostanti.g, p.Tratti(0).PerditeLoc(1).Ph, 9)
     End Sub
 
     ' The archive list shows roughness 0 (smooth, Blasius) as "bassa", as the archive's combo sets it.
