@@ -141,9 +141,6 @@ Public NotInheritable Class ZenvozoIO
             connUte.Open()
         Catch ex As Exception
             Try
-                ' Set before the move so ChiudiConnServer knows to copy the temp database back,
-                ' even if the open below fails.
-                bDatiServer = True
                 If My.Computer.FileSystem.FileExists(My.Computer.FileSystem.SpecialDirectories.Temp & "\zenvozoU.db") Then
                     My.Computer.FileSystem.DeleteFile(My.Computer.FileSystem.SpecialDirectories.Temp & "\zenvozoU.db")
                 End If
@@ -159,6 +156,9 @@ Public NotInheritable Class ZenvozoIO
                 ' deleted first. From here on the shared folder has no zenvozoU.db until
                 ' ChiudiConnServer copies it back.
                 My.Computer.FileSystem.MoveFile(percorsoDb & "\zenvozoU.db", My.Computer.FileSystem.SpecialDirectories.Temp & "\zenvozoU.db")
+                ' Set once the database has moved, so ChiudiConnServer copies it back even if the
+                ' open below fails, and never deletes the shared database when the move failed.
+                bDatiServer = True
                 Try
                     connUte.ConnectionString = StringaConn(ZenvozoIO.TipoConn.Sqlite, My.Computer.FileSystem.SpecialDirectories.Temp & "\zenvozoU.db")
                     connUte.Open()
